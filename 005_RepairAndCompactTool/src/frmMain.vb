@@ -205,7 +205,7 @@ Public Class frmMain
 
             If (backupDirectoryFound) Then
                 Dim now = DateTimeOffset.Now
-                Dim timeStamp As String = Format(now.ToString("yyyyMMddhhmmss"), "Short")
+                Dim timeStamp As String = now.ToString("yyyyMMddhhmmss")
                 Dim fileName As String = Path.GetFileNameWithoutExtension(sourceFileName)
                 backupDestination = Path.Combine(backupFolderPath, fileName)
                 ' For C:\Data\app.mdb and "_PreRepairAndCompact" this gives
