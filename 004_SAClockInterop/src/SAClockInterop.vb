@@ -63,7 +63,7 @@ Partial Public Class SAClockInterop
         If Not ManagedClockBuffer Is Nothing Then ManagedClockBuffer.Dispose()
     End Sub
 
-    Private Sub InteropUserControl_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
+    Private Sub InteropUserControl_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DoubleClick, pnlBackground.DoubleClick
         RaiseEvent DblClick()
     End Sub
 
@@ -270,9 +270,9 @@ Partial Public Class SAClockInterop
             If prvtMilitary Then
                 ' The offset is added to the time of day before formatting. "HH" gives 00 to 23.
                 ' "h ... tt" gives 1 to 12 with an AM/PM marker.
-                strTime = Format(TimeOfDay.Add(prvtOffset), "HH:mm:ss")
+                strTime = Format(Now.Add(prvtOffset), "HH:mm:ss")
             Else
-                strTime = Format(TimeOfDay.Add(prvtOffset), "h:mm:ss tt")
+                strTime = Format(Now.Add(prvtOffset), "h:mm:ss tt")
             End If
             If strTime <> strLastTime Then
                 strLastTime = strTime
@@ -282,7 +282,7 @@ Partial Public Class SAClockInterop
                 If bolOnlyIfChanged = False Then Call DrawTime(strTime)
             End If
         Else
-            strTime = Format(TimeOfDay.Add(prvtOffset), "hh:mm:ss")
+            strTime = Format(Now.Add(prvtOffset), "hh:mm:ss")
             If strTime <> strLastTime Then
                 strLastTime = strTime
                 Call DrawTime(strTime)
