@@ -1,0 +1,128 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports InteropServiceMonitor
+
+' InteropServiceMonitor (001): the service monitor control as an ActiveX host uses it, over the
+' service manager stand-in (a state file per service).
+Public Class InteropServiceMonitorTests
+    Implements IDisposable
+
+    Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "svc_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_Host As New Form
+    Private ReadOnly m_Monitor As New InteropUserControl
+
+    Public Sub New()
+        Directory.CreateDirectory(m_Folder)
+        Environment.SetEnvironmentVariable("SERVICE_STATE_FOLDER", m_Folder)
+        m_Host.Controls.Add(m_Monitor)
+        m_Host.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Host.Close()
+        Environment.SetEnvironmentVariable("SERVICE_STATE_FOLDER", Nothing)
+        Directory.Delete(m_Folder, True)
+    End Sub
+
+    Private Property State As String
+        Get
+            Return File.ReadAllText(Path.Combine(m_Folder, "Meter"))
+        End Get
+        Set(value As String)
+            File.WriteAllText(Path.Combine(m_Folder, "Meter"), value)
+        End Set
+    End Property
+
+    Private Function Shown() As String
+        Pump(1100)
+        Dim label As Label = Find(Of Label)(m_Monitor, "lblServiceState")
+        Dim button As Button = Find(Of Button)(m_Monitor, "btnStart")
+        Return label.Text & "/" & label.BackColor.Name & "/" & button.Text & "/" & button.Enabled
+    End Function
+
+    <Fact>
+    Public Sub ShowsTheStateOfTheServiceEachSecond()
+        Assert.Equal("Unknown/Control/Start/False", Shown())
+        State = "Running"
+        m_Monitor.ServiceName = "Meter"
+        Assert.Equal("Running/GreenYellow/Stop/True", Shown())
+        State = "Stopped"
+        Assert.Equal("Stopped/Red/Start/True", Shown())
+    End Sub
+
+    <Fact>
+    Public Sub TheButtonStartsAndStopsTheService()
+        State = "Stopped"
+        m_Monitor.ServiceName = "Meter"
+        Shown()
+        Find(Of Button)(m_Monitor, "btnStart").PerformClick()
+        Assert.Equal("Running", State)
+        Assert.Equal("Running/GreenYellow/Stop/True", Shown())
+        Find(Of Button)(m_Monitor, "btnStart").PerformClick()
+        Assert.Equal("Stopped", State)
+    End Sub
+
+    <Fact>
+    Public Sub CallersStartStopAndAskWhetherItRuns()
+        State = "Stopped"
+        m_Monitor.ServiceName = "Meter"
+        Assert.False(m_Monitor.IsRunning())
+        m_Monitor.StartService()
+        Assert.Equal("Running", State)
+        m_Monitor.StartService()
+        m_Monitor.StopService()
+        Assert.Equal("Stopped", State)
+        m_Monitor.RunningColor = Color.Blue
+        m_Monitor.NewAppender()
+        Assert.Equal("", m_Monitor.ServiceName)
+        Assert.Equal(Color.GreenYellow, m_Monitor.RunningColor)
+    End Sub
+
+    <Fact>
+    Public Sub RestartStartsTheServiceAgainOnlyOnceItHasStopped()
+        State = "Running"
+        m_Monitor.ServiceName = "Meter"
+        Shown()
+        m_Monitor.RestartService()
+        State = "StopPending"
+        Assert.Equal("StopPending/Red/Start/True", Shown())
+        Pump(2000)
+        Assert.Equal("StopPending", State)
+        State = "Stopped"
+        Pump(3200)
+        Assert.Equal("Running", State)
+    End Sub
+
+    <Fact>
+    Public Sub PendingStatesShowThePendingColour()
+        m_Monitor.ServiceName = "Meter"
+        m_Monitor.PendingColor = Color.Orange
+        For Each pending As String In {"StartPending", "ContinuePending", "Paused"}
+            State = pending
+            Assert.Equal(pending & "/Orange/Start/True", Shown())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CommonActiveXMembersAndRegistration()
+        m_Monitor.BackgroundColor = &HFF
+        Assert.Equal(Color.Red.ToArgb(), m_Monitor.BackColor.ToArgb())
+        m_Monitor.ForeColor = SystemColors.ControlText
+        Assert.Equal(&H80000012, m_Monitor.ForegroundColor)
+        Dim clicks As New List(Of String)
+        AddHandler m_Monitor.Click, Sub() clicks.Add("Click")
+        AddHandler m_Monitor.DblClick, Sub() clicks.Add("DblClick")
+        For Each raise As String In {"OnClick", "OnDoubleClick"}
+            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_Monitor, {EventArgs.Empty})
+        Next
+        Assert.Equal({"Click", "DblClick"}, clicks.ToArray())
+        Dim t As Type = GetType(InteropUserControl)
+        Dim clsid As String = "CLSID\{9D7D4EC8-66AD-442E-85D3-5ED6FCC58599}"
+        t.GetMethod("Register", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {t})
+        Assert.NotNull(Registry.ClassesRoot.OpenSubKey(clsid & "\Control"))
+        t.GetMethod("Unregister", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {t})
+        Assert.Null(Registry.ClassesRoot.OpenSubKey(clsid))
+    End Sub
+End Class
