@@ -14,8 +14,8 @@ Class clsGenericPort
     Private prvtPortInfo As New clsPortInfo()
 
 
-    Friend Event DataReceived As DataMod.IPort.DataReceivedEventHandler
-    Friend Event PortStateChanged As DataMod.IPort.PortStateChangedEventHandler
+    Friend Event DataReceived As DataMod.IPort.DataReceivedEventHandler Implements DataMod.IPort.DataReceived
+    Friend Event PortStateChanged As DataMod.IPort.PortStateChangedEventHandler Implements DataMod.IPort.PortStateChanged
 
     Friend Overridable Property PortOpen As Boolean
         Get
