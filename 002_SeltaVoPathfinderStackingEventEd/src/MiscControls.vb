@@ -35,3 +35,56 @@ Public Class SmallFButton
         End Using
     End Sub
 End Class
+
+Public Class RightSideDownArrowButton
+    Inherits Button
+    Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(pevent)
+        ' The text stays at the left; a 7-pixel-wide down arrow is painted near the right edge.
+        If Me.Width > 16 And Me.Height > 10 Then
+            Dim ArrowPen As Pen = New Pen(Color.Black, 1)
+            Dim StartX As Integer = Me.Width - 14
+            Dim StartY As Integer = (Me.Height \ 2) - 2
+            With pevent.Graphics
+                For i As Integer = 0 To 3
+                    .DrawLine(ArrowPen, StartX + (i), StartY + (i), StartX + 6 - (i), StartY + (i))
+                Next
+            End With
+        End If
+    End Sub
+End Class
+
+Public Class CenteredDownArrowButton
+    Inherits Button
+    Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(pevent)
+        ' A 7-pixel-wide down arrow in the middle of the button.
+        Dim ArrowPen As Pen = New Pen(Color.Black, 1)
+        Dim StartX As Integer = (Me.Width \ 2) - 3
+        Dim StartY As Integer = (Me.Height \ 2) - 2
+        With pevent.Graphics
+            For i As Integer = 0 To 3
+                .DrawLine(ArrowPen, StartX + (i), StartY + (i), StartX + 6 - (i), StartY + (i))
+            Next
+        End With
+    End Sub
+End Class
+
+Public Class GradientTableLayoutPanel
+    Inherits TableLayoutPanel
+    Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
+        ' A vertical gradient from the back colour to the lightest control colour.
+        If Me.Width > 0 And Me.Height > 0 Then
+            Using Brush As New Drawing2D.LinearGradientBrush(Me.ClientRectangle, Me.BackColor, SystemColors.ControlLightLight, Drawing2D.LinearGradientMode.Vertical)
+                e.Graphics.FillRectangle(Brush, Me.ClientRectangle)
+            End Using
+        End If
+    End Sub
+End Class
+
+Public Class DoubleBufferedListView
+    Inherits ListView
+    Public Sub New()
+        Me.DoubleBuffered = True
+    End Sub
+End Class

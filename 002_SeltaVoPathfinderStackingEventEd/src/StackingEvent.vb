@@ -295,7 +295,7 @@ Partial Public Class StackingEvent
     ''' </summary>
     Public Function UniqueItemName(ByRef item As IStackingEventUniqueListItem, _
                                    ByVal nameToValidate As String, _
-                                   Optional ByRef conformedName As String = "") As Boolean
+                                   Optional ByRef conformedName As String = "") As Boolean Implements IStackingEventUniqueListHost.UniqueItemName
         Dim itemSfr As IStackingEventFactor = TryCast(item, IStackingEventFactor)
 
         Dim retVal As Boolean = False

@@ -167,7 +167,7 @@ Public Class StackingEventAction
 	''' Copies the values but not Parent, so the clone stays unattached until a list adopts it.
 	''' FullRole is copied so ToCopy files the clone under the same list.
 	''' </summary>
-	Shared Function Clone(source As StackingEventAction) As StackingEventAction
+	Shared Overloads Function Clone(source As StackingEventAction) As StackingEventAction
 
 		Dim result As New StackingEventAction
 		With result
@@ -293,7 +293,7 @@ Public Class StackingEventAction
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks>Used to pass to the StackingEventDialogFactory.Add method</remarks>
-    Shared Function ToXML(ByRef source As StackingEventAction) As XElement
+    Shared Overloads Function ToXML(ByRef source As StackingEventAction) As XElement
 
         ' strType becomes the element name, so it has to be a valid XML name or XElement throws.
         Dim action As XElement = New XElement(source.strType)
@@ -331,7 +331,7 @@ Public Class StackingEventAction
     ''' Builds a throwaway StackingEvent so a copy uses the same XML form that
     ''' StackingEvent.Ingest_FromPaste reads. An action whose FullRole matches no case is left out.
     ''' </summary>
-    Shared Function ToCopy(ByRef sources As StackingEventAction()) As XElement
+    Shared Overloads Function ToCopy(ByRef sources As StackingEventAction()) As XElement
 
         Dim SE As New StackingEvent
 

@@ -120,6 +120,15 @@ Partial Public MustInherit Class StackingEventBase
     ''' Gets/sets the IStackingEventUniqueListHost (if any) that is available to auto-generate
     ''' this item's Name prior to adding it to its list.
     ''' </summary>
+    ''' <summary>
+    ''' Position within the host's list; -1 here, where no list is known.
+    ''' </summary>
+    Public Overridable ReadOnly Property Index As Integer
+        Get
+            Return -1
+        End Get
+    End Property
+
     Public Property Parent() As SeltaVo.Pathfinder.StackingEventEditor.IStackingEventUniqueListHost Implements SeltaVo.Pathfinder.StackingEventEditor.IStackingEventUniqueListItem.Parent
         Get
             Return m_Parent
@@ -137,7 +146,7 @@ Partial Public MustInherit Class StackingEventBase
     ''' Setting a Name replaces spaces with underscores and may be adjusted further by the host
     ''' for uniqueness; the stored name can differ from the value assigned.
     ''' </summary>
-    Public Property Name() As String
+    Public Property Name() As String Implements IStackingEventUniqueListItem.Name
         Get
             Return m_Name
         End Get
@@ -428,7 +437,7 @@ Public MustInherit Class StackingEventFactorBase
     ''' <summary>
     ''' Re-exposes the inherited Index so it can fill IStackingEventFactor.Index.
     ''' </summary>
-    Public Overloads ReadOnly Property Index As Integer Implements IStackingEventFactor.Index
+    Public Overrides ReadOnly Property Index As Integer Implements IStackingEventFactor.Index
         Get
             Return MyBase.Index
         End Get
@@ -573,7 +582,7 @@ Public MustInherit Class StackingEventFactorBase
                 If (.FullRole = StackingEventFactorFullRole.Qualifier) Then
                     ' Boolean.Parse accepts only "True"/"False" in any case and throws
                     ' FormatException on other text, so State cannot be set to empty here.
-                    CType(Me, StackingEventQualifier).DesiredState = CType(Boolean.Parse(value), Nullable(Of Boolean))
+                    CType(Me, StackingEventQualifier).DesiredState = Boolean.Parse(value)
 
                 End If
 

@@ -34,6 +34,7 @@ Partial Public Class StackingEventEditor
     Private WithEvents m_StackingEventGroup As StackingEventGroup
     Private m_StackingEventGroup_ChangesMade As Boolean
 
+    Private m_StackingEvent As StackingEvent
     Private m_StackingEvent_ChangesMade As Boolean
     Private m_StackingEvent_Name As String
     Private m_StackingEvent_BeingAdded As Boolean
@@ -913,7 +914,7 @@ Partial Public Class StackingEventEditor
                 For Each eventFactorFieldsQuery As StackingEventFactorType In eventFactorTypeList
                     ' The type ID travels in the StringTag, so each field reply can be tied to its
                     ' type.
-                    GetListRequest(New PFSGetListRequest("StackEventChildFields " & eventFactorFieldsQuery.ID, AddressOf u_StackingEventList_FillFactorPaletteTypes, eventFactorFieldsQuery.ID.ToString))
+                    Me.GetListRequest(New PFSGetListRequest("StackEventChildFields " & eventFactorFieldsQuery.ID, AddressOf u_StackingEventList_FillFactorPaletteTypes, eventFactorFieldsQuery.ID.ToString))
                 Next
             End If
         End If
@@ -1283,7 +1284,7 @@ Partial Public Class StackingEventEditor
                     m_FullSelectionTrait = targetTrait
                     Dim query As String = ExtractGetListName(m_FullSelectionRequests(0))
                     query &= ExtractRelyTraitValue(m_FullSelectionTrait)
-                    GetListRequest(New PFSGetListRequest(query, AddressOf StackingEventFactorTraitEditor_ExposeFullSelection, ""))
+                    Me.GetListRequest(New PFSGetListRequest(query, AddressOf StackingEventFactorTraitEditor_ExposeFullSelection, ""))
                 End If
             End If
         End If
@@ -1317,7 +1318,7 @@ Partial Public Class StackingEventEditor
             If m_FullSelectionRequests.Count > 0 Then
                 Dim query As String = ExtractGetListName(m_FullSelectionRequests(0))
                 query &= ExtractRelyTraitValue(m_FullSelectionTrait)
-                GetListRequest(New PFSGetListRequest(query, AddressOf StackingEventFactorTraitEditor_ExposeFullSelection, ""))
+                Me.GetListRequest(New PFSGetListRequest(query, AddressOf StackingEventFactorTraitEditor_ExposeFullSelection, ""))
             Else
                 Using FullSelectionDialog As New DTraitFullSelectionGrid With {.Sources = m_FullSelectionData, .SelectedValue = m_FullSelectionTraitEditor.GetTraitValue}
                     Dim dRes As DialogResult = FullSelectionDialog.ShowDialog()

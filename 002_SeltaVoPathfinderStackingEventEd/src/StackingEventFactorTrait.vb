@@ -30,10 +30,8 @@ Public Structure StackingEventFactorTrait
 
     Public Sub New(ByVal id As Integer, Optional parentId As Integer = -1)
 
-        ' Clears every field first; the arrays are then set to empty, not Nothing, so
-        ' SetupDefault can count them safely.
-        Me = Nothing
-
+        ' A new structure starts with every field cleared; the arrays are then set to empty, not
+        ' Nothing, so SetupDefault can count them safely.
         Me.ParentID = parentId
         Me.Avail = 0
         Me.ID = id

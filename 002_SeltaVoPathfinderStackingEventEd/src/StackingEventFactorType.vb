@@ -102,9 +102,8 @@ Partial Public Structure StackingEventFactorType
 #Region "Constructors"
 
     Public Sub New(ByVal id As Integer)
-        ' Clears every field first; Description stays Nothing and Role keeps its zero value.
-        Me = Nothing
-
+        ' A new structure starts with every field cleared; Description stays Nothing and Role
+        ' keeps its zero value.
         With Me
             .intAvail = 0
             .intID = id
@@ -128,6 +127,23 @@ Partial Public Structure StackingEventFactorType
 
     Public Function ToCopy() As String
         Return StackingEventFactorType.ToCopy(Me)
+    End Function
+
+    ''' <summary>
+    ''' The type's own fields, under the column names of the server's StackEventChildren list.
+    ''' </summary>
+    Public Shared Function ToXML(ByRef source As StackingEventFactorType) As XElement
+        Return New XElement("StackingEventFactorType",
+                            New XElement("ID", source.ID),
+                            New XElement("Avail", source.Avail),
+                            New XElement("Name", source.Name),
+                            New XElement("Description", source.Description),
+                            New XElement("Type", source.Role.ToString),
+                            New XElement("XMLName", source.XmlElementName))
+    End Function
+
+    Public Shared Function ToCopy(ByRef source As StackingEventFactorType) As String
+        Return StackingEventFactorType.ToXML(source).ToString
     End Function
 
     Public Shared Function Clone(ByRef source As StackingEventFactorType) As StackingEventFactorType

@@ -22,7 +22,7 @@ Partial Class StackingEventGroupList
         Me.u_StackingEventGroupName = New System.Windows.Forms.TextBox
         Me.u_StackingEventGroupDescriptionLabel = New System.Windows.Forms.Label
         Me.u_StackingEventGroupDescription = New System.Windows.Forms.TextBox
-        Me.u_StackingEventGroup_DetailsButton = New StackingEventEditor.CenteredDownArrowButton
+        Me.u_StackingEventGroup_DetailsButton = New SeltaVo.Pathfinder.StackingEventEditor.CenteredDownArrowButton
         Me.u_StackingEventsEdge = New System.Windows.Forms.TableLayoutPanel
         Me.u_RightShadow = New System.Windows.Forms.Label
         Me.u_BottomShadow = New System.Windows.Forms.Label
@@ -56,7 +56,7 @@ Partial Class StackingEventGroupList
         Me.u_AddButton = New System.Windows.Forms.Button
         Me.u_EditButton = New System.Windows.Forms.Button
         Me.u_RemoveButton = New System.Windows.Forms.Button
-        Me.u_StackingEventDetailsLayoutPanel = New StackingEventEditor.GradientTableLayoutPanel
+        Me.u_StackingEventDetailsLayoutPanel = New SeltaVo.Pathfinder.StackingEventEditor.GradientTableLayoutPanel
         Me.u_StackingEventDescription = New System.Windows.Forms.TextBox
         Me.u_StackingEventNameLabel = New System.Windows.Forms.Label
         Me.u_StackingEventName = New System.Windows.Forms.TextBox
@@ -71,7 +71,7 @@ Partial Class StackingEventGroupList
         Me.u_StackingEventActionsIfMet = New System.Windows.Forms.Label
         Me.u_StackingEventActionsIfMetDelayLabel = New System.Windows.Forms.Label
         Me.u_StackingEventActionsIfMetDelay = New System.Windows.Forms.TextBox
-        Me.u_DelayIfMetEllipsisButton = New StackingEventEditor.RightSideRightArrowButton
+        Me.u_DelayIfMetEllipsisButton = New SeltaVo.Pathfinder.StackingEventEditor.RightSideRightArrowButton
         Me.u_DetailsSpacer03 = New System.Windows.Forms.Label
         Me.u_StackingEventDelayedActionsIfMetLabel = New System.Windows.Forms.Label
         Me.u_StackingEventDelayedActionsIfMet = New System.Windows.Forms.Label
@@ -82,7 +82,7 @@ Partial Class StackingEventGroupList
         Me.u_StackingEventActionsIfNotMet = New System.Windows.Forms.Label
         Me.u_StackingEventActionsIfNotMetDelayLabel = New System.Windows.Forms.Label
         Me.u_StackingEventActionsIfNotMetDelay = New System.Windows.Forms.TextBox
-        Me.u_DelayIfNotMetEllipsisButton = New StackingEventEditor.RightSideRightArrowButton
+        Me.u_DelayIfNotMetEllipsisButton = New SeltaVo.Pathfinder.StackingEventEditor.RightSideRightArrowButton
         Me.u_DetailsSpacer05 = New System.Windows.Forms.Label
         Me.u_StackingEventDelayedActionsIfNotMetLabel = New System.Windows.Forms.Label
         Me.u_StackingEventDelayedActionsIfNotMet = New System.Windows.Forms.Label

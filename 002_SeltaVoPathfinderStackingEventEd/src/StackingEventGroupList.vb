@@ -74,6 +74,11 @@ Partial Public Class StackingEventGroupList
 
     Private m_RecheckDragDrop As Boolean
 
+    ''' <summary>
+    ''' The events of the drag this list started, so that a move can take them out of the group.
+    ''' </summary>
+    Private m_StackingEventsBeingMoved As StackingEvent()
+
 #End Region
 
 #Region "Public Events"

@@ -96,7 +96,7 @@ Public Class StackingEventQualifier : Inherits StackingEventFactorBase
     Public Overrides Function ToCopy() As String
         Return StackingEventQualifier.ToCopy(New StackingEventQualifier() {Me}).ToString
     End Function
-    Public Shared Function Clone(ByVal source As StackingEventQualifier) As StackingEventQualifier
+    Public Shared Overloads Function Clone(ByVal source As StackingEventQualifier) As StackingEventQualifier
         Dim newQualifier As New StackingEventQualifier
         Dim tOption As String
 
@@ -201,7 +201,7 @@ Public Class StackingEventQualifier : Inherits StackingEventFactorBase
 
         Return newFactor
     End Function
-    Public Shared Function ToXML(ByRef source As StackingEventQualifier) As XElement
+    Public Shared Overloads Function ToXML(ByRef source As StackingEventQualifier) As XElement
         '   The method returns the source as an XElement.
         '   A new XElement object is instantiated as a clone of the source 
         '   interface element.
@@ -232,7 +232,7 @@ Public Class StackingEventQualifier : Inherits StackingEventFactorBase
         '   returns the XElement object for the qualifier
         Return newElement
     End Function
-    Public Shared Function ToCopy(ByRef sources() As StackingEventQualifier) As XElement
+    Public Shared Overloads Function ToCopy(ByRef sources() As StackingEventQualifier) As XElement
         ' The clones are wrapped in a temporary StackingEvent so the copy is a whole event
         ' element. That is the shape Ingest_FromPaste reads back through
         ' StackingEvent.Ingest_FromPaste.

@@ -32,7 +32,25 @@ Public Enum StackingEventFactorFullRole
     DelayedIfMetAction
     IfNotMetAction
     DelayedIfNotMetAction
+    None = -1
 End Enum
+
+''' <summary>
+''' How the qualifiers combine; the order of the Logic combo's items.
+''' </summary>
+Public Enum QualifierLogicType
+    Any
+    All
+End Enum
+
+Public Enum TimeType
+    Millisecond
+    Second
+    Minute
+    Hour
+End Enum
+
+Public Delegate Sub ListItemChangedEventHandler(ByVal sender As Object, ByVal e As ListChangedEventArgs)
 
 Public Interface IStackingEventBase
     Property Description() As String
@@ -43,6 +61,7 @@ Public Interface IStackingEventBase
 End Interface
 
 Public Interface IStackingEventFactor
+    Inherits IStackingEventUniqueListItem
     Inherits IStackingEventBase
     ReadOnly Property Index() As Integer
     ReadOnly Property Type() As String

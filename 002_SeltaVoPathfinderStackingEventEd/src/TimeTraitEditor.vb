@@ -124,7 +124,7 @@ Public Class TimeTraitEditor
                 Exit Sub
             End If
             'raise event to reset trait
-            RaiseEvent _RevalueTrait(Me, TraitName, traitValue)
+            RaiseEvent _RevalueTrait(Me, New String() {TraitName, traitValue})
         End If
     End Sub
     Protected m_PreviousValue As String
