@@ -83,7 +83,7 @@ Partial Class DUserPass
         Me.tlpMain.Controls.Add(Me.txtUsername, 1, 1)
         Me.tlpMain.Controls.Add(Me.lblPassword, 0, 2)
         Me.tlpMain.Controls.Add(Me.txtPassword, 1, 2)
-        Me.tlpMain.Controls.Add(Me.tlpStandardButtons, 2, 3)
+        Me.tlpMain.Controls.Add(Me.tlpStandardButtons, 0, 3)
         Me.tlpMain.Location = New System.Drawing.Point(0, 0)
         Me.tlpMain.Name = "tlpMain"
         Me.tlpMain.RowCount = 4

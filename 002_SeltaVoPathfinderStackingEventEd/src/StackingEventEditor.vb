@@ -782,7 +782,7 @@ Partial Public Class StackingEventEditor
         If m_StackingEventFactorTypes.Count <= 0 Then
             m_WaitForFactorTypes = AddressOf u_StackingEventList__EditStackingEventFactor
             m_WaitForFactorTypes_Args = {sender, e}
-            GetListRequest(New PFSGetListRequest("Routers", Nothing, ""))
+            GetListRequest(New PFSGetListRequest("StackEventChildren", AddressOf FillStackingEventFactorTypeList, ""))
         Else
             If e.Indexes.Count > 0 Then
                 ' Only the first selected index is edited.

@@ -195,10 +195,10 @@ Partial Public Class StackingEventList
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_OkButton.Click
-        RaiseEvent SaveStackingEvent(Me, EventArgs.Empty)
+        RaiseEvent _SaveStackingEvent(Me, EventArgs.Empty)
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_CancelButton.Click
-        RaiseEvent CloseStackingEventList(Me, EventArgs.Empty)
+        RaiseEvent _CloseStackingEventList(Me, EventArgs.Empty)
     End Sub
 
     Private Sub u_AddMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_AddMenuItem.Click
@@ -325,7 +325,8 @@ Partial Public Class StackingEventList
     ''' the host can mark the rule as unsaved.
     ''' </summary>
     Private Sub m_StackingEvent_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles m_StackingEvent.PropertyChanged
-        RaiseEvent ChangesMadeToStackingEvent(Me, EventArgs.Empty)
+        RaiseEvent _ChangesMadeToStackingEvent(Me, EventArgs.Empty)
+        _ShowStackingEventOptions()
     End Sub
 
     Private Sub u_AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_AddButton.Click
@@ -376,7 +377,7 @@ Partial Public Class StackingEventList
 
     Private Sub u_EditButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles u_EditButton.Click
         ' Starting an edit closes the internal palette if it is open.
-        If m_InternalPaletteActive Then _HideInternalPalette()
+        _EditSelectedStackingEventFactor(m_PrimarySelector)
     End Sub
 
     Private Sub u_RemoveButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles u_RemoveButton.Click

@@ -1,0 +1,49 @@
+''' <summary>
+''' Asks for the address of the PathfinderPC Server after a connection was refused. IPAddress holds
+''' what was typed when OK closes the dialog.
+''' </summary>
+Public Class DServerAddress
+    Inherits System.Windows.Forms.Form
+
+    Public IPAddress As String
+
+    Friend WithEvents tlpMain As New TableLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ColumnCount = 2, .RowCount = 3, .Padding = New Padding(6)}
+    Friend WithEvents lblHeader As New Label With {.AutoSize = True, .Text = "Please enter the address of the PathfinderPC Server:", .Margin = New Padding(3, 6, 3, 12)}
+    Friend WithEvents lblAddress As New Label With {.AutoSize = True, .Text = "Address:", .Anchor = AnchorStyles.Left}
+    Friend WithEvents txtAddress As New TextBox With {.Width = 200}
+    Friend WithEvents tlpStandardButtons As New FlowLayoutPanel With {.AutoSize = True, .Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft}
+    Friend WithEvents btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOk As New Button With {.Text = "OK"}
+
+    Public Sub New()
+        tlpMain.Controls.Add(lblHeader, 0, 0)
+        tlpMain.SetColumnSpan(lblHeader, 2)
+        tlpMain.Controls.Add(lblAddress, 0, 1)
+        tlpMain.Controls.Add(txtAddress, 1, 1)
+        tlpStandardButtons.Controls.AddRange(New Control() {btnCancel, btnOk})
+        tlpMain.Controls.Add(tlpStandardButtons, 0, 2)
+        tlpMain.SetColumnSpan(tlpStandardButtons, 2)
+        Me.Controls.Add(tlpMain)
+        Me.AutoSize = True
+        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.AcceptButton = btnOk
+        Me.CancelButton = btnCancel
+        Me.Text = "PathfinderPC Server Address"
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        IPAddress = txtAddress.Text.Trim
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+End Class
