@@ -7,13 +7,13 @@ Public Class DServerAddress
 
     Public IPAddress As String
 
-    Friend WithEvents tlpMain As New TableLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ColumnCount = 2, .RowCount = 3, .Padding = New Padding(6)}
-    Friend WithEvents lblHeader As New Label With {.AutoSize = True, .Text = "Please enter the address of the PathfinderPC Server:", .Margin = New Padding(3, 6, 3, 12)}
-    Friend WithEvents lblAddress As New Label With {.AutoSize = True, .Text = "Address:", .Anchor = AnchorStyles.Left}
-    Friend WithEvents txtAddress As New TextBox With {.Width = 200}
-    Friend WithEvents tlpStandardButtons As New FlowLayoutPanel With {.AutoSize = True, .Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft}
-    Friend WithEvents btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOk As New Button With {.Text = "OK"}
+    Friend WithEvents tlpMain As New TableLayoutPanel With {.Name = "tlpMain", .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ColumnCount = 2, .RowCount = 3, .Padding = New Padding(6)}
+    Friend WithEvents lblHeader As New Label With {.Name = "lblHeader", .AutoSize = True, .Text = "Please enter the address of the PathfinderPC Server:", .Margin = New Padding(3, 6, 3, 12)}
+    Friend WithEvents lblAddress As New Label With {.Name = "lblAddress", .AutoSize = True, .Text = "Address:", .Anchor = AnchorStyles.Left}
+    Friend WithEvents txtAddress As New TextBox With {.Name = "txtAddress", .Width = 200}
+    Friend WithEvents tlpStandardButtons As New FlowLayoutPanel With {.Name = "tlpStandardButtons", .AutoSize = True, .Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft}
+    Friend WithEvents btnCancel As New Button With {.Name = "btnCancel", .Text = "Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOk As New Button With {.Name = "btnOk", .Text = "OK"}
 
     Public Sub New()
         tlpMain.Controls.Add(lblHeader, 0, 0)

@@ -5,15 +5,15 @@
 Public Class DStackEventAdvanced
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents tlpMain As New TableLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ColumnCount = 2, .RowCount = 4, .Padding = New Padding(6)}
-    Friend WithEvents lblMaxCount As New Label With {.AutoSize = True, .Text = "Loop inhibitor, maximum count:", .Anchor = AnchorStyles.Left}
-    Friend WithEvents nudMaxCount As New NumericUpDown With {.Minimum = 0, .Maximum = Integer.MaxValue, .Width = 90}
-    Friend WithEvents lblPerMilliseconds As New Label With {.AutoSize = True, .Text = "Per milliseconds:", .Anchor = AnchorStyles.Left}
-    Friend WithEvents nudPerMilliseconds As New NumericUpDown With {.Minimum = 0, .Maximum = Integer.MaxValue, .Width = 90}
-    Friend WithEvents chkLoopInhibited As New CheckBox With {.AutoSize = True, .Text = "Loop inhibited", .Enabled = False}
-    Friend WithEvents tlpStandardButtons As New FlowLayoutPanel With {.AutoSize = True, .Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft}
-    Friend WithEvents btnCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOk As New Button With {.Text = "OK"}
+    Friend WithEvents tlpMain As New TableLayoutPanel With {.Name = "tlpMain", .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ColumnCount = 2, .RowCount = 4, .Padding = New Padding(6)}
+    Friend WithEvents lblMaxCount As New Label With {.Name = "lblMaxCount", .AutoSize = True, .Text = "Loop inhibitor, maximum count:", .Anchor = AnchorStyles.Left}
+    Friend WithEvents nudMaxCount As New NumericUpDown With {.Name = "nudMaxCount", .Minimum = 0, .Maximum = Integer.MaxValue, .Width = 90}
+    Friend WithEvents lblPerMilliseconds As New Label With {.Name = "lblPerMilliseconds", .AutoSize = True, .Text = "Per milliseconds:", .Anchor = AnchorStyles.Left}
+    Friend WithEvents nudPerMilliseconds As New NumericUpDown With {.Name = "nudPerMilliseconds", .Minimum = 0, .Maximum = Integer.MaxValue, .Width = 90}
+    Friend WithEvents chkLoopInhibited As New CheckBox With {.Name = "chkLoopInhibited", .AutoSize = True, .Text = "Loop inhibited", .Enabled = False}
+    Friend WithEvents tlpStandardButtons As New FlowLayoutPanel With {.Name = "tlpStandardButtons", .AutoSize = True, .Anchor = AnchorStyles.Right, .FlowDirection = FlowDirection.RightToLeft}
+    Friend WithEvents btnCancel As New Button With {.Name = "btnCancel", .Text = "Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOk As New Button With {.Name = "btnOk", .Text = "OK"}
 
     Public Sub New(ByVal maxCount As Integer, ByVal perMilliseconds As Integer, ByVal loopInhibited As Boolean)
         tlpMain.Controls.Add(lblMaxCount, 0, 0)

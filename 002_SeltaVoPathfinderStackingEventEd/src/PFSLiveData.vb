@@ -16,7 +16,7 @@ Public Class PFSLiveData
         Me.m_RecvBytes = New List(Of Byte())
         Me.m_Connection = conn
     End Sub
-    Private Sub ToSendText_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub ToSendText_KeyUp(sender As Object, e As KeyEventArgs) Handles u_ToSendText.KeyUp
         If e.KeyCode = Keys.Enter Then
 
             If m_Connection IsNot Nothing Then

@@ -14,6 +14,22 @@ Partial Public Class StackingEventList
     Private Shared ReadOnly FactorRoles As StackingEventFactorFullRole() = {StackingEventFactorFullRole.Qualifier, _
         StackingEventFactorFullRole.IfMetAction, StackingEventFactorFullRole.DelayedIfMetAction, _
         StackingEventFactorFullRole.IfNotMetAction, StackingEventFactorFullRole.DelayedIfNotMetAction}
+    Private Shared ReadOnly FactorListCaptions As String() = {"Qualifiers ({0}):", "Actions If Met ({0}):", _
+        "Delayed Actions If Met ({0}):", "Actions If Not Met ({0}):", "Delayed Actions If Not Met ({0}):"}
+
+    Private Function FactorListLabels() As Label()
+        Return {u_QualifiersListLabel, u_ActionsIfMetListLabel, u_DelayedActionsIfMetListLabel, u_ActionsIfNotMetListLabel, u_DelayedActionsIfNotMetListLabel}
+    End Function
+
+    ''' <summary>
+    ''' Each list's caption with its count, e.g. "Qualifiers (2):".
+    ''' </summary>
+    Private Sub _ShowFactorCounts()
+        Dim labels As Label() = FactorListLabels()
+        For i As Integer = 0 To FactorRoles.Length - 1
+            labels(i).Text = String.Format(FactorListCaptions(i), m_StackingEvent.Get_FactorItems(FactorRoles(i)).Length)
+        Next
+    End Sub
 
 #Region "Expose"
 
@@ -41,6 +57,7 @@ Partial Public Class StackingEventList
         u_StackingEventQualifierLogic.DataBindings.Add("SelectedItem", m_StackingEvent, "Logic_Caption", False, DataSourceUpdateMode.OnPropertyChanged)
 
         _ShowStackingEventOptions()
+        _ShowFactorCounts()
         _ClearFactorDetails()
         _HideInternalPalette()
         _ChangePrimarySelector(StackingEventFactorFullRole.Qualifier)
@@ -149,7 +166,7 @@ Partial Public Class StackingEventList
     ''' </summary>
     Private Sub _ChangePrimarySelector(ByVal selector As StackingEventFactorFullRole)
         m_PrimarySelector = selector
-        Dim labels As Label() = {u_QualifiersListLabel, u_ActionsIfMetListLabel, u_DelayedActionsIfMetListLabel, u_ActionsIfNotMetListLabel, u_DelayedActionsIfNotMetListLabel}
+        Dim labels As Label() = FactorListLabels()
         For i As Integer = 0 To FactorRoles.Length - 1
             labels(i).Font = New Font(labels(i).Font, If(FactorRoles(i) = selector, FontStyle.Bold, FontStyle.Regular))
         Next
@@ -286,6 +303,7 @@ Partial Public Class StackingEventList
                 Next
             End If
         Next
+        _ShowFactorCounts()
         RaiseEvent _ChangesMadeToStackingEvent(Me, EventArgs.Empty)
     End Sub
 
