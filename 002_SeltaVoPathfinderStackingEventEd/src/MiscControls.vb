@@ -40,16 +40,9 @@ Public Class RightSideDownArrowButton
     Inherits Button
     Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(pevent)
-        ' The text stays at the left; a 7-pixel-wide down arrow is painted near the right edge.
+        ' The text stays at the left; the arrow is painted near the right edge.
         If Me.Width > 16 And Me.Height > 10 Then
-            Dim ArrowPen As Pen = New Pen(Color.Black, 1)
-            Dim StartX As Integer = Me.Width - 14
-            Dim StartY As Integer = (Me.Height \ 2) - 2
-            With pevent.Graphics
-                For i As Integer = 0 To 3
-                    .DrawLine(ArrowPen, StartX + (i), StartY + (i), StartX + 6 - (i), StartY + (i))
-                Next
-            End With
+            CenteredDownArrowButton.DrawDownArrow(pevent.Graphics, Me.Width - 14, (Me.Height \ 2) - 2)
         End If
     End Sub
 End Class
@@ -58,15 +51,18 @@ Public Class CenteredDownArrowButton
     Inherits Button
     Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(pevent)
-        ' A 7-pixel-wide down arrow in the middle of the button.
-        Dim ArrowPen As Pen = New Pen(Color.Black, 1)
-        Dim StartX As Integer = (Me.Width \ 2) - 3
-        Dim StartY As Integer = (Me.Height \ 2) - 2
-        With pevent.Graphics
+        DrawDownArrow(pevent.Graphics, (Me.Width \ 2) - 3, (Me.Height \ 2) - 2)
+    End Sub
+
+    ''' <summary>
+    ''' A 7-pixel-wide, 4-pixel-tall down arrow whose top-left corner is at (StartX, StartY).
+    ''' </summary>
+    Friend Shared Sub DrawDownArrow(ByVal g As Graphics, ByVal StartX As Integer, ByVal StartY As Integer)
+        Using ArrowPen As Pen = New Pen(Color.Black, 1)
             For i As Integer = 0 To 3
-                .DrawLine(ArrowPen, StartX + (i), StartY + (i), StartX + 6 - (i), StartY + (i))
+                g.DrawLine(ArrowPen, StartX + (i), StartY + (i), StartX + 6 - (i), StartY + (i))
             Next
-        End With
+        End Using
     End Sub
 End Class
 
