@@ -117,10 +117,6 @@ Partial Public MustInherit Class StackingEventBase
     Public MustOverride Function ToCopy() As String Implements IStackingEventBase.ToCopy
 
     ''' <summary>
-    ''' Gets/sets the IStackingEventUniqueListHost (if any) that is available to auto-generate
-    ''' this item's Name prior to adding it to its list.
-    ''' </summary>
-    ''' <summary>
     ''' Position within the host's list; -1 here, where no list is known.
     ''' </summary>
     Public Overridable ReadOnly Property Index As Integer
@@ -129,6 +125,10 @@ Partial Public MustInherit Class StackingEventBase
         End Get
     End Property
 
+    ''' <summary>
+    ''' Gets/sets the IStackingEventUniqueListHost (if any) that is available to auto-generate
+    ''' this item's Name prior to adding it to its list.
+    ''' </summary>
     Public Property Parent() As SeltaVo.Pathfinder.StackingEventEditor.IStackingEventUniqueListHost Implements SeltaVo.Pathfinder.StackingEventEditor.IStackingEventUniqueListItem.Parent
         Get
             Return m_Parent

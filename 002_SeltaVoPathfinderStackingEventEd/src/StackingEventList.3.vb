@@ -321,8 +321,8 @@ Partial Public Class StackingEventList
     End Sub
 
     ''' <summary>
-    ''' Any property change on the stacking event is passed on as ChangesMadeToStackingEvent, so
-    ''' the host can mark the rule as unsaved.
+    ''' Any property change on the stacking event is passed on as _ChangesMadeToStackingEvent, so
+    ''' the host can mark the rule as unsaved, and the options menu shows the new values.
     ''' </summary>
     Private Sub m_StackingEvent_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles m_StackingEvent.PropertyChanged
         RaiseEvent _ChangesMadeToStackingEvent(Me, EventArgs.Empty)
@@ -376,7 +376,7 @@ Partial Public Class StackingEventList
     End Sub
 
     Private Sub u_EditButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles u_EditButton.Click
-        ' Starting an edit closes the internal palette if it is open.
+        ' Edits the selected factor; starting an edit closes the internal palette if it is open.
         _EditSelectedStackingEventFactor(m_PrimarySelector)
     End Sub
 
