@@ -138,6 +138,22 @@ Public Class StackingEventEditorJobsTests
     End Sub
 
     <Fact>
+    Public Sub FactorsAreCopiedPastedAndRemovedWithTheKeys()
+        Using server As New RunningProgram("stubs/PathfinderServer")
+            RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
+            EditEvent(0)
+            Dim qualifiers As ListView = Find(Of ListView)(EventScreen, "u_QualifiersListView")
+            qualifiers.Items(0).Selected = True
+            Raise(qualifiers, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.C))
+            Raise(qualifiers, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.V))
+            Assert.Equal({"Mic_On_PGM", "Mic_On_PGM1"}, qualifiers.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+            Answering(Sub() Raise(qualifiers, "OnKeyUp", New KeyEventArgs(Keys.Delete)), DialogResult.Yes)
+            Assert.Equal(1, qualifiers.Items.Count)
+            Assert.Equal("Qualifiers (1):", Find(Of Label)(EventScreen, "u_QualifiersListLabel").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AdvancedSetsTheLoopInhibitorOfTheSelectedEvents()
         Dim events As ListView = Find(Of ListView)(GroupScreen, "u_StackingEventsList")
         events.Items(0).Selected = True
