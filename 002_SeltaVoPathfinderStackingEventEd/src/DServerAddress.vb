@@ -20,20 +20,30 @@ Public Class DServerAddress
         tlpMain.SetColumnSpan(lblHeader, 2)
         tlpMain.Controls.Add(lblAddress, 0, 1)
         tlpMain.Controls.Add(txtAddress, 1, 1)
-        tlpStandardButtons.Controls.AddRange(New Control() {btnCancel, btnOk})
-        tlpMain.Controls.Add(tlpStandardButtons, 0, 2)
-        tlpMain.SetColumnSpan(tlpStandardButtons, 2)
-        Me.Controls.Add(tlpMain)
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.AcceptButton = btnOk
-        Me.CancelButton = btnCancel
-        Me.Text = "PathfinderPC Server Address"
+        DServerAddress.LayOutDialog(Me, tlpMain, tlpStandardButtons, btnOk, btnCancel, "PathfinderPC Server Address")
+    End Sub
+
+    ''' <summary>
+    ''' The layout these small dialogs share: their table, OK and Cancel at the bottom right, and a
+    ''' fixed frame that sizes itself to the table.
+    ''' </summary>
+    Friend Shared Sub LayOutDialog(ByVal dialog As Form, ByVal table As TableLayoutPanel, ByVal buttons As FlowLayoutPanel, ByVal ok As Button, ByVal cancel As Button, ByVal title As String)
+        buttons.Controls.AddRange(New Control() {cancel, ok})
+        table.Controls.Add(buttons, 0, table.RowCount - 1)
+        table.SetColumnSpan(buttons, 2)
+        With dialog
+            .Controls.Add(table)
+            .AutoSize = True
+            .AutoSizeMode = AutoSizeMode.GrowAndShrink
+            .FormBorderStyle = FormBorderStyle.FixedDialog
+            .StartPosition = FormStartPosition.CenterParent
+            .MaximizeBox = False
+            .MinimizeBox = False
+            .ShowInTaskbar = False
+            .AcceptButton = ok
+            .CancelButton = cancel
+            .Text = title
+        End With
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click

@@ -21,20 +21,7 @@ Public Class DStackEventAdvanced
         tlpMain.Controls.Add(lblPerMilliseconds, 0, 1)
         tlpMain.Controls.Add(nudPerMilliseconds, 1, 1)
         tlpMain.Controls.Add(chkLoopInhibited, 0, 2)
-        tlpStandardButtons.Controls.AddRange(New Control() {btnCancel, btnOk})
-        tlpMain.Controls.Add(tlpStandardButtons, 0, 3)
-        tlpMain.SetColumnSpan(tlpStandardButtons, 2)
-        Me.Controls.Add(tlpMain)
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.AcceptButton = btnOk
-        Me.CancelButton = btnCancel
-        Me.Text = "Advanced"
+        DServerAddress.LayOutDialog(Me, tlpMain, tlpStandardButtons, btnOk, btnCancel, "Advanced")
         nudMaxCount.Value = maxCount
         nudPerMilliseconds.Value = perMilliseconds
         chkLoopInhibited.Checked = loopInhibited
