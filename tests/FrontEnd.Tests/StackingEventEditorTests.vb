@@ -27,8 +27,15 @@ Public Class StackingEventEditorTests
         File.WriteAllText(written, StackingEventGroup.ToXML(group).ToString())
         Dim again As StackingEventGroup = StackingEventGroup.Ingest_FromFile(New FileInfo(written))
         File.Delete(written)
-        Assert.Equal(StackingEventGroup.ToXML(group).ToString(), StackingEventGroup.ToXML(again).ToString())
+        ' Version is the group's last-modified time, which reading a file stamps anew (SaveLocation).
+        Assert.Equal(WithoutVersion(group), WithoutVersion(again))
     End Sub
+
+    Private Shared Function WithoutVersion(group As StackingEventGroup) As String
+        Dim xml As XElement = StackingEventGroup.ToXML(group)
+        xml.Element("Version").Remove()
+        Return xml.ToString()
+    End Function
 
     <Fact>
     Public Sub CopiedEventsPasteAsTheSameEvents()
