@@ -381,11 +381,12 @@ Partial Public Class StackingEventEditor
                 ' Returns on the Hide signal or after 3000 ms, whichever comes first. A Hide set
                 ' while no pass was waiting stays signalled and ends the next pass's wait at once.
                 m_ShowWaiting_Hide.WaitOne(3000)
-                Call _ShowWaiting_Hide(Me, EventArgs.Empty)
                 If m_ThreadLocker.TryEnterReadLock(-1) Then
                     terminate = m_ShowWaiting_Terminate
                     m_ThreadLocker.ExitReadLock()
                 End If
+                ' A control that is closing or disposed during the wait is no longer touched.
+                If Not terminate Then Call _ShowWaiting_Hide(Me, EventArgs.Empty)
             End If
         End While
     End Sub
