@@ -3,6 +3,8 @@
 set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# Registration tests write Mono's registry here, not in the machine's.
+export MONO_REGISTRY_PATH=$(mktemp -d)
 dotnet build FrontEnd.sln -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
@@ -14,7 +16,7 @@ total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$summary")
 errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$summary")
 failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$summary")
 skipped=$(sed -E 's/.*Skipped: ([0-9]+).*/\1/' <<<"$summary")
-rm -f "$log"
+rm -rf "$log" "$MONO_REGISTRY_PATH"
 if [ -z "$summary" ]; then echo "0 passed, 1 failed"; exit 1; fi
 failed=$((failed + errors))
 echo "$((total - failed - skipped)) passed, $failed failed"

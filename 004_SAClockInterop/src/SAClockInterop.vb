@@ -94,6 +94,7 @@ Partial Public Class SAClockInterop
         End Get
         Set(ByVal value As Integer)
             MyBase.ForeColor = ActiveXControlHelpers.GetColorFromOleColor(value)
+            DrawClock()
         End Set
     End Property
     'Com Interop doesn't play nice with some .net structures.
@@ -103,6 +104,7 @@ Partial Public Class SAClockInterop
         End Get
         Set(ByVal value As Integer)
             MyBase.BackColor = ActiveXControlHelpers.GetColorFromOleColor(value)
+            DrawClock()
         End Set
     End Property
 
@@ -530,8 +532,8 @@ Partial Public Class SAClockInterop
         If pnlBackground.Width <> Width Then pnlBackground.Width = Width
         If pnlBackground.Height <> Height Then pnlBackground.Height = Height
 
-        ' The buffers are reallocated and radii recomputed only when the control size differs from
-        ' the last drawn size. Otherwise the existing buffers are redrawn in place.
+        ' The buffers are reallocated only when the control size differs from the last drawn size.
+        ' Otherwise the existing buffers are redrawn in place. The radii follow the clock size.
         If Width <> CWidth Then
             bolSizeChanged = True
             CWidth = Width
@@ -558,8 +560,8 @@ Partial Public Class SAClockInterop
         If bolSizeChanged = True Then
             ManagedFaceBuffer = BufferedGraphicsManager.Current.Allocate(pnlBackground.CreateGraphics, New Rectangle(0, 0, pnlBackground.Width, pnlBackground.Height))
             ManagedClockBuffer = BufferedGraphicsManager.Current.Allocate(pnlBackground.CreateGraphics, New Rectangle(0, 0, pnlBackground.Width, pnlBackground.Height))
-            Call InitSizes()
         End If
+        Call InitSizes()
 
         'Clear the buffer
         With ManagedFaceBuffer.Graphics
@@ -984,6 +986,7 @@ Partial Public Class SAClockInterop
             Catch ex As Exception
                 Font = oldFont
             End Try
+            DrawClock()
         End Set
     End Property
 
@@ -999,6 +1002,7 @@ Partial Public Class SAClockInterop
             Catch ex As Exception
                 Font = oldFont
             End Try
+            DrawClock()
         End Set
     End Property
 
@@ -1015,6 +1019,7 @@ Partial Public Class SAClockInterop
                     Font = New Font(Font, Font.Style Xor FontStyle.Bold)
                 End If
             End If
+            DrawClock()
         End Set
     End Property
 
@@ -1030,6 +1035,7 @@ Partial Public Class SAClockInterop
                     Font = New Font(Font, Font.Style Xor FontStyle.Underline)
                 End If
             End If
+            DrawClock()
         End Set
     End Property
 
@@ -1045,6 +1051,7 @@ Partial Public Class SAClockInterop
                     Font = New Font(Font, Font.Style Xor FontStyle.Italic)
                 End If
             End If
+            DrawClock()
         End Set
     End Property
 
@@ -1137,6 +1144,10 @@ Partial Public Class SAClockInterop
             elem.InnerText = .FaceNumbers
             elemMain.AppendChild(elem)
 
+            elem = xmlMain.CreateElement("AutoSizeClock")
+            elem.InnerText = .AutoSizeClock
+            elemMain.AppendChild(elem)
+
             elem = xmlMain.CreateElement("ClockWidth")
             elem.InnerText = .ClockWidth
             elemMain.AppendChild(elem)
@@ -1159,10 +1170,6 @@ Partial Public Class SAClockInterop
 
             elem = xmlMain.CreateElement("BackgroundImageStretch")
             elem.InnerText = .BackgroundImageStretch
-            elemMain.AppendChild(elem)
-
-            elem = xmlMain.CreateElement("AutoSizeClock")
-            elem.InnerText = .AutoSizeClock
             elemMain.AppendChild(elem)
 
             elem = xmlMain.CreateElement("FontName")
@@ -1272,6 +1279,8 @@ Partial Public Class SAClockInterop
                                     'Integer Values
                                 Case "clockwidth" : .ClockWidth = CInt(sub_child.InnerText)
                                 Case "clockheight" : .ClockHeight = CInt(sub_child.InnerText)
+                                Case "clocktop" : .ClockTop = CInt(sub_child.InnerText)
+                                Case "clockleft" : .ClockLeft = CInt(sub_child.InnerText)
                                 Case "backgroundpicture" : .BackGroundPicture = sub_child.InnerText
                                 Case "backgroundimagestretch" : .BackgroundImageStretch = CBool(sub_child.InnerText)
                                 Case "autosizeclock" : .AutoSizeClock = CBool(sub_child.InnerText)
@@ -1322,7 +1331,7 @@ Partial Public Class SAClockInterop
         Get
             ' Only hours, minutes and seconds are shown, so any whole days in the offset are left
             ' out of the text and out of the XML.
-            Return ([String].Format("{0:D2}:{1:D2}:{2:D2}", prvtOffset.Hours, prvtOffset.Minutes, prvtOffset.Seconds))
+            Return ([String].Format("{0}{1:D2}:{2:D2}:{3:D2}", If(prvtOffset.Ticks < 0, "-", ""), Math.Abs(prvtOffset.Hours), Math.Abs(prvtOffset.Minutes), Math.Abs(prvtOffset.Seconds)))
 
         End Get
         Set(ByVal value As String)

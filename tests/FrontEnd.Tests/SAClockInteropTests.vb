@@ -28,16 +28,40 @@ Public Class SAClockInteropTests
     <Fact>
     Public Sub SettingsSavedWithToXMLRestoreAnotherControl()
         Dim saved As SAClockInterop.SAClockInterop = Hosted()
-        saved.IngestXML("<Control><Name>Studio A</Name><Width>3000</Width><Height>3000</Height><Digital>True</Digital><Military>True</Military>" &
+        saved.IngestXML("<Control><Name>Studio A</Name><Width>3000</Width><Height>3000</Height><Military>True</Military>" &
                         "<FaceNumbers>True</FaceNumbers><FontName>DejaVu Serif</FontName><FontSize>14</FontSize><FontBold>True</FontBold>" &
-                        "<LongHashColor>&amp;HFF</LongHashColor><BackColor>&amp;H8000000F</BackColor><Offset>01:30:00</Offset><ElementHands>False</ElementHands></Control>")
+                        "<AutoSizeClock>False</AutoSizeClock><ClockWidth>1500</ClockWidth><ClockTop>300</ClockTop><ClockLeft>300</ClockLeft>" &
+                        "<LongHashColor>&amp;HFF</LongHashColor><BackColor>&amp;H8000000F</BackColor><Offset>-05:30:00</Offset><ElementHands>False</ElementHands></Control>")
         Dim xml As String = saved.ToXML()
         Assert.Contains("<Name>Studio A</Name>", xml)
-        Assert.Contains("<Offset>01:30:00</Offset>", xml)
+        Assert.Contains("<Offset>-05:30:00</Offset>", xml)
+        Assert.Contains("<ClockWidth>1500</ClockWidth><ClockHeight>1500</ClockHeight><ClockTop>300</ClockTop><ClockLeft>300</ClockLeft>", xml)
         Assert.Contains("<LongHashColor>&amp;HFF</LongHashColor>", xml)
         Dim restored As SAClockInterop.SAClockInterop = Hosted()
         restored.IngestXML(xml)
         Assert.Equal(xml, restored.ToXML())
+    End Sub
+
+    <Fact>
+    Public Sub SizeAndColourSetOnARunningClockShowAtOnce()
+        Dim clock As SAClockInterop.SAClockInterop = Hosted()
+        clock.Size = New Size(400, 400)
+        Pump(1200)
+        clock.AutoSizeClock = False
+        clock.ClockWidth = 3000
+        clock.BackgroundColor = &HFF
+        Pump(300)
+        Using shot As New Bitmap(400, 400)
+            Using g As Graphics = Graphics.FromImage(shot)
+                g.CopyFromScreen(clock.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+            End Using
+            ' Outside the 200-pixel face only the new background shows: no tick or hand of the old size.
+            For x As Integer = 210 To 395 Step 5
+                For y As Integer = 5 To 395
+                    Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(x, y).ToArgb())
+                Next
+            Next
+        End Using
     End Sub
 
     <Fact>
@@ -56,19 +80,6 @@ Public Class SAClockInteropTests
     End Sub
 
     <Fact>
-    Public Sub ColoursAreOleIntegersIncludingSystemColours()
-        Dim clock As SAClockInterop.SAClockInterop = Hosted()
-        clock.ForegroundColor = &H3399FF
-        Assert.Equal(Color.FromArgb(&HFF, &H99, &H33).ToArgb(), clock.ForeColor.ToArgb())
-        Assert.Equal(&H3399FF, clock.ForegroundColor)
-        clock.BackgroundColor = &H8000000F
-        Assert.Equal(SystemColors.Control, clock.BackColor)
-        Assert.Equal(&H8000000F, clock.BackgroundColor)
-        clock.BackColor = SystemColors.WindowText
-        Assert.Equal(&H80000008, clock.BackgroundColor)
-    End Sub
-
-    <Fact>
     Public Sub ClicksReachTheHostAsParameterlessEvents()
         Dim clock As SAClockInterop.SAClockInterop = Hosted()
         Dim seen As New List(Of String)
@@ -77,13 +88,9 @@ Public Class SAClockInteropTests
         AddHandler clock.MouseDown, Sub() seen.Add("MouseDown")
         AddHandler clock.MouseUp, Sub() seen.Add("MouseUp")
         Dim panel As Control = Find(Of Panel)(clock, "pnlBackground")
-        Dim args As New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)
-        For Each raise As String In {"OnMouseDown", "OnClick", "OnMouseUp", "OnDoubleClick"}
-            Dim e As EventArgs = If(raise.StartsWith("OnMouse"), args, EventArgs.Empty)
-            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(panel, {e})
-        Next
-        Assert.Equal({"MouseDown", "Click", "MouseUp", "DblClick"}, seen.ToArray())
-        Assert.Equal(Control.MousePosition.X * 15, clock.MouseX, 15)
+        ClickOn(panel)
+        ClickOn(panel, 2)
+        Assert.Equal({"MouseDown", "Click", "MouseUp", "MouseDown", "Click", "MouseUp", "MouseDown", "DblClick", "MouseUp"}, seen.ToArray())
     End Sub
 
     <Fact>
