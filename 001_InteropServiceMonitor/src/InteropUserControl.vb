@@ -46,7 +46,7 @@ Public Class InteropUserControl
     ''' <remarks></remarks>
     Public Shadows Event DblClick()
 
-    Private Sub InteropUserControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
+    Private Sub InteropUserControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click, lblServiceState.Click
         RaiseEvent Click()
     End Sub
 
@@ -55,7 +55,7 @@ Public Class InteropUserControl
         timCheckState.Enabled = False
     End Sub
 
-    Private Sub InteropUserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
+    Private Sub InteropUserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick, lblServiceState.DoubleClick
         RaiseEvent DblClick()
     End Sub
 
@@ -503,6 +503,7 @@ Public Class InteropUserControl
             ' a service that will not restart.
             If DateDiff(DateInterval.Second, m_RestartStartTime.DateTime, DateTimeOffset.Now.DateTime) > 30 Then
                 m_RestartTimer.Enabled = False
+                m_RestartStartTime = Nothing
             End If
         Else
             m_RestartStartTime = DateTimeOffset.Now

@@ -256,9 +256,9 @@ Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' End stops the process at once, closing every open form including results windows.
+    ''' Application.Exit closes every open form, results windows included, and ends the program.
     ''' </summary>
     Private Sub buExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buExit.Click
-        End
+        Application.Exit()
     End Sub
 End Class

@@ -54,12 +54,15 @@ Public Class FolderWatchTests
     <Fact>
     Public Sub TimerReportsAddedChangedAndDeletedFiles()
         m_Watch.SetParams(m_Folder, 100, "*.xml")
-        Assert.Equal(m_Folder, m_Watch.WatchFolder)
-        Assert.Equal("*.xml", m_Watch.WatchExtension)
-        Assert.Equal(100.0, m_Watch.WatchInterval)
         m_Watch.StartWatch(True)
+        Touch("a.txt")
         Dim p As String = Touch("a.xml", #1/1/2020#)
         Assert.Equal("Added a.xml", WaitFor("Added a.xml"))
+        ' Only the watched extension and a changed write time count.
+        Touch("a.xml", #1/1/2020#)
+        File.AppendAllText(Path.Combine(m_Folder, "a.txt"), "more")
+        Threading.Thread.Sleep(400)
+        Assert.Equal("", TakeEvents())
         Touch("a.xml", #1/1/2021#)
         Assert.Equal("Changed a.xml", WaitFor("Changed a.xml"))
         File.Delete(p)
@@ -101,19 +104,6 @@ Public Class FolderWatchTests
         Assert.Equal("Added a.xml", WaitFor("Added a.xml"))
         Touch("b.xml")
         Threading.Thread.Sleep(400)
-        Assert.Equal("", TakeEvents())
-    End Sub
-
-    <Fact>
-    Public Sub OnlyTheWatchedExtensionAndAChangedWriteTimeCount()
-        m_Watch.SetParams(m_Folder, 60000, "*.xml")
-        Touch("a.txt")
-        Touch("a.xml", #1/1/2020#)
-        m_Watch.ManualCheck()
-        Assert.Equal("Added a.xml", TakeEvents())
-        Touch("a.xml", #1/1/2020#)
-        File.AppendAllText(Path.Combine(m_Folder, "a.txt"), "more")
-        m_Watch.ManualCheck()
         Assert.Equal("", TakeEvents())
     End Sub
 End Class

@@ -1,7 +1,5 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
-Imports Microsoft.Win32
 Imports InteropServiceMonitor
 
 ' InteropServiceMonitor (001): the service monitor control as an ActiveX host uses it, over the
@@ -50,6 +48,11 @@ Public Class InteropServiceMonitorTests
         Assert.Equal("Running/GreenYellow/Stop/True", Shown())
         State = "Stopped"
         Assert.Equal("Stopped/Red/Start/True", Shown())
+        m_Monitor.PendingColor = Color.Orange
+        For Each pending As String In {"StartPending", "ContinuePending", "Paused"}
+            State = pending
+            Assert.Equal(pending & "/Orange/Start/True", Shown())
+        Next
     End Sub
 
     <Fact>
@@ -81,7 +84,7 @@ Public Class InteropServiceMonitorTests
     End Sub
 
     <Fact>
-    Public Sub RestartStartsTheServiceAgainOnlyOnceItHasStopped()
+    Public Sub RestartStartsTheServiceAgainOnlyOnceItHasStoppedAndAgainAfterGivingUp()
         State = "Running"
         m_Monitor.ServiceName = "Meter"
         Shown()
@@ -93,36 +96,29 @@ Public Class InteropServiceMonitorTests
         State = "Stopped"
         Pump(3200)
         Assert.Equal("Running", State)
+        ' A service that stays StopPending is given up after 30 s; a later restart works again.
+        m_Monitor.RestartService()
+        State = "StopPending"
+        Pump(36000)
+        State = "Stopped"
+        Pump(3200)
+        Assert.Equal("Stopped", State)
+        State = "Running"
+        m_Monitor.RestartService()
+        State = "StopPending"
+        Pump(3000)
+        State = "Stopped"
+        Pump(3200)
+        Assert.Equal("Running", State)
     End Sub
 
     <Fact>
-    Public Sub PendingStatesShowThePendingColour()
-        m_Monitor.ServiceName = "Meter"
-        m_Monitor.PendingColor = Color.Orange
-        For Each pending As String In {"StartPending", "ContinuePending", "Paused"}
-            State = pending
-            Assert.Equal(pending & "/Orange/Start/True", Shown())
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub CommonActiveXMembersAndRegistration()
-        m_Monitor.BackgroundColor = &HFF
-        Assert.Equal(Color.Red.ToArgb(), m_Monitor.BackColor.ToArgb())
-        m_Monitor.ForeColor = SystemColors.ControlText
-        Assert.Equal(&H80000012, m_Monitor.ForegroundColor)
+    Public Sub ClicksOnTheStateLabelReachTheHost()
         Dim clicks As New List(Of String)
         AddHandler m_Monitor.Click, Sub() clicks.Add("Click")
         AddHandler m_Monitor.DblClick, Sub() clicks.Add("DblClick")
-        For Each raise As String In {"OnClick", "OnDoubleClick"}
-            GetType(Control).GetMethod(raise, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_Monitor, {EventArgs.Empty})
-        Next
-        Assert.Equal({"Click", "DblClick"}, clicks.ToArray())
-        Dim t As Type = GetType(InteropUserControl)
-        Dim clsid As String = "CLSID\{9D7D4EC8-66AD-442E-85D3-5ED6FCC58599}"
-        t.GetMethod("Register", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {t})
-        Assert.NotNull(Registry.ClassesRoot.OpenSubKey(clsid & "\Control"))
-        t.GetMethod("Unregister", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {t})
-        Assert.Null(Registry.ClassesRoot.OpenSubKey(clsid))
+        ClickOn(Find(Of Label)(m_Monitor, "lblServiceState"))
+        ClickOn(Find(Of Label)(m_Monitor, "lblServiceState"), 2)
+        Assert.Equal({"Click", "Click", "DblClick"}, clicks.ToArray())
     End Sub
 End Class

@@ -33,9 +33,8 @@ Public Class RepairAndCompactTests
     End Function
 
     <Fact>
-    Public Sub ListsTheMdbFilesOfTheTypedFolderAndAtStartTheProgramFolder()
+    Public Sub ListsTheMdbFilesOfTheTypedFolder()
         Dim list As ListBox = Find(Of ListBox)(m_Main, "FileList")
-        Assert.Equal(Path.GetDirectoryName(Application.ExecutablePath), Find(Of TextBox)(m_Main, "DirectoryPath").Text)
         Find(Of TextBox)(m_Main, "DirectoryPath").Text = m_Folder
         Assert.Equal({Path.Combine(m_Folder, "app.mdb")}, list.Items.Cast(Of String)().ToArray())
         Find(Of TextBox)(m_Main, "DirectoryPath").Text = Path.Combine(m_Folder, "missing")
@@ -62,6 +61,7 @@ Public Class RepairAndCompactTests
         Assert.Equal({"No database selected"}, Messages.ToArray())
         Dim before As String = Files()
         Assert.Contains("canceled by user", Repair(DialogResult.No))
+        Assert.Equal(before, Files())
         File.WriteAllText(Path.Combine(m_Folder, "app.ldb"), "")
         before = Files()
         Assert.Contains("currently in use", Repair(DialogResult.Yes))
@@ -77,5 +77,28 @@ Public Class RepairAndCompactTests
         Assert.DoesNotContain("Compact and repair successful", log)
         Assert.Equal("original", File.ReadAllText(Path.Combine(m_Folder, "app.mdb")))
         Assert.False(File.Exists(Path.Combine(m_Folder, "app_ForCleaning.mdb")))
+    End Sub
+
+    ' The program as a user runs it from a folder holding a database: the first file of the start-up
+    ' list repaired (Yes), Done, then Exit, which ends the program cleanly each time.
+    <Fact>
+    Public Sub TheProgramRepairsAFileOfItsOwnFolderAndExitsCleanly()
+        For Each f As String In {"RepairAndCompactTool.exe", "Interop.JRO.dll"}
+            File.Copy(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), f), Path.Combine(m_Folder, f))
+        Next
+        m_Main.Close()
+        Pump(500)
+        For round As Integer = 1 To 3
+            Using program As Process = Process.Start("mono", Path.Combine(m_Folder, "RepairAndCompactTool.exe"))
+                ClickWindow("Repair and Compact", 40, 66)
+                For Each button As String In {"Repair And Compact", "Yes", "Done", "Exit"}
+                    ClickWindow(button)
+                Next
+                Assert.True(program.WaitForExit(10000))
+                Assert.Equal(0, program.ExitCode)
+            End Using
+            Assert.Equal(round * 2, Directory.GetFiles(Path.Combine(m_Folder, "Backup"), "app_*.mdb").Length)
+            Threading.Thread.Sleep(1000)
+        Next
     End Sub
 End Class
