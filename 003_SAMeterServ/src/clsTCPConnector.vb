@@ -1,8 +1,9 @@
 Imports System.Net.Sockets
 
 ''' <summary>
-''' One client accepted by clsTCPServer. It reads on a thread of its own and passes each chunk, with
-''' this connection's SocketID, to ReceivedDataCallback; a close by the peer is reported once through
+''' One client accepted by clsTCPServer. It reads on a thread of its own and keeps what it has read
+''' until strEOM, passing on whole messages only (up to the last strEOM), with this connection's
+''' SocketID, to ReceivedDataCallback; a close by the peer is reported once through
 ''' ClosedClientReport. SendData never throws, since clsTCPServer holds its lock around it.
 ''' </summary>
 Class clsTCPConnector
@@ -32,16 +33,27 @@ Class clsTCPConnector
     Private Sub ReadLoop()
         Dim buffer(4095) As Byte
         Dim count As Integer
+        Dim pending As String = ""
+        Dim whole As Integer
         Try
             Do
                 count = m_Stream.Read(buffer, 0, buffer.Length)
                 If count = 0 Then Exit Do
-                If ReceivedDataCallback IsNot Nothing Then ReceivedDataCallback(System.Text.Encoding.ASCII.GetString(buffer, 0, count), SocketID)
+                pending &= System.Text.Encoding.ASCII.GetString(buffer, 0, count)
+                whole = pending.LastIndexOf(strEOM)
+                If whole > -1 Then
+                    whole += strEOM.Length
+                    If ReceivedDataCallback IsNot Nothing Then ReceivedDataCallback(pending.Substring(0, whole), SocketID)
+                    pending = pending.Substring(whole)
+                End If
             Loop
         Catch ex As Exception
         End Try
         ' Only the first of a close by the peer and Dispose gets here past the exchange.
-        If Threading.Interlocked.Exchange(m_Closed, 1) = 0 AndAlso ClosedClientReport IsNot Nothing Then ClosedClientReport(Me)
+        Try
+            If Threading.Interlocked.Exchange(m_Closed, 1) = 0 AndAlso ClosedClientReport IsNot Nothing Then ClosedClientReport(Me)
+        Catch ex As Exception
+        End Try
     End Sub
 
     Friend Sub SendData(ByVal strData As String)

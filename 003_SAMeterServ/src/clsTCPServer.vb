@@ -105,9 +105,11 @@ Class clsTCPServer
                 strId = Format(Now(), "yyyymmddhhmmss")
                 strId &= CStr(m_Clients.Count + 1)
                 client.SocketID = CLng(strId) + newRand.Next(1, 100000)
-                client.AcceptConnection(tcpConnect)
                 client.strEOM = Me.PortInfo.PortEOM
-                m_Clients.Add(client)
+                client.AcceptConnection(tcpConnect)
+                SyncLock m_Clients
+                    m_Clients.Add(client)
+                End SyncLock
 
                 If Me.PortInfo.PortInitData <> Nothing Then
                     client.SendData(Me.PortInfo.PortInitData)
@@ -183,18 +185,22 @@ Class clsTCPServer
         Try
             m_SendLock.AcquireWriterLock(500)
 
-            If subId > 0 Then
-                For Each tcp As clsTCPConnector In m_Clients
-                    If tcp.SocketID = subId Then
+            ' Walking the clients while the accept loop adds one, or a closed one is removed, breaks
+            ' the collection; so the walk takes the lock that they take.
+            SyncLock m_Clients
+                If subId > 0 Then
+                    For Each tcp As clsTCPConnector In m_Clients
+                        If tcp.SocketID = subId Then
+                            tcp.SendData(data)
+                            Exit For
+                        End If
+                    Next
+                Else
+                    For Each tcp As clsTCPConnector In m_Clients
                         tcp.SendData(data)
-                        Exit For
-                    End If
-                Next
-            Else
-                For Each tcp As clsTCPConnector In m_Clients
-                    tcp.SendData(data)
-                Next
-            End If
+                    Next
+                End If
+            End SyncLock
             m_SendLock.ReleaseWriterLock()
         Catch ex As Exception
             Throw New Exception("TCP Server SendData Error - " & Err.Description)

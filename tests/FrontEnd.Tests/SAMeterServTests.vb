@@ -63,8 +63,24 @@ Public Class SAMeterServTests
     <Fact>
     Public Sub LooksUpRouterAndPointAndSendsAOneChannelSourceAsMono()
         Using client As New LineClient(9501)
-            client.Send("sm SRC 1 3")
-            Assert.Equal("MTR SRC 1 3 127.0.0.2/3 PEEK:-150:-150 RMS:-180:-180", client.WaitFor("MTR SRC"))
+            client.Send("sm SRC 1 5")
+            Assert.Equal("MTR SRC 1 5 127.0.0.2/3 PEEK:-150:-150 RMS:-180:-180", client.WaitFor("MTR SRC"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TwoClientsAtOnceEachGetTheirOwnMeterLines()
+        Using a As New LineClient(9501), b As New LineClient(9501)
+            a.Send("sm SRC 127.0.0.2/", "")
+            Threading.Thread.Sleep(200)
+            b.Send("sm DST 127.0.0.2/2")
+            Threading.Thread.Sleep(200)
+            a.Send("1")
+            Assert.NotNull(a.WaitFor("MTR SRC 1 1 127.0.0.2/1"))
+            Assert.NotNull(b.WaitFor("MTR DST 1 2 127.0.0.2/2"))
+            Threading.Thread.Sleep(500)
+            Assert.DoesNotContain(a.Take(), Function(l) l.StartsWith("MTR DST"))
+            Assert.DoesNotContain(b.Take(), Function(l) l.StartsWith("MTR SRC"))
         End Using
     End Sub
 

@@ -101,8 +101,8 @@ Public Class LineClient
         End Try
     End Sub
 
-    Public Sub Send(line As String)
-        Dim bytes As Byte() = Encoding.ASCII.GetBytes(line & vbCrLf)
+    Public Sub Send(line As String, Optional lineEnd As String = vbCrLf)
+        Dim bytes As Byte() = Encoding.ASCII.GetBytes(line & lineEnd)
         m_Client.GetStream().Write(bytes, 0, bytes.Length)
     End Sub
 
