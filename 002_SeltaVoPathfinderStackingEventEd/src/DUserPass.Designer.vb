@@ -76,7 +76,7 @@ Partial Class DUserPass
         Me.tlpMain.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.tlpMain.ColumnCount = 3
         Me.tlpMain.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
-        Me.tlpMain.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
+        Me.tlpMain.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 240.0!))
         Me.tlpMain.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
         Me.tlpMain.Controls.Add(Me.lblHeader, 0, 0)
         Me.tlpMain.Controls.Add(Me.lblUsername, 0, 1)
@@ -90,7 +90,7 @@ Partial Class DUserPass
         Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle)
-        Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 35.0!))
         Me.tlpMain.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.tlpMain.Size = New System.Drawing.Size(340, 148)
         Me.tlpMain.TabIndex = 1

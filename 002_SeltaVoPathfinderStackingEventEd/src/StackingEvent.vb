@@ -158,7 +158,9 @@ Partial Public Class StackingEvent
         End Get
         Set(ByVal value As String)
             ' Only this caption path limits the delay to 1 to 60,000 ms and may show a message
-            ' box; assigning IfMetDelay directly does neither.
+            ' box; assigning IfMetDelay directly does neither. The caption it already shows
+            ' changes nothing.
+            If value = IfMetDelay_Caption Then Return
             IfMetDelay = Import_DelayCaption(value)
             OnPropertyChanged(New PropertyChangedEventArgs("IfMetDelay_Caption"))
             OnPropertyChanged(New PropertyChangedEventArgs("IfMetDelay"))
@@ -181,6 +183,7 @@ Partial Public Class StackingEvent
         End Get
         Set(ByVal value As String)
             ' Same limits as IfMetDelay_Caption; assigning IfNotMetDelay directly bypasses them.
+            If value = IfNotMetDelay_Caption Then Return
             IfNotMetDelay = Import_DelayCaption(value)
             OnPropertyChanged(New PropertyChangedEventArgs("IfNotMetDelay_Caption"))
             OnPropertyChanged(New PropertyChangedEventArgs("IfNotMetDelay"))

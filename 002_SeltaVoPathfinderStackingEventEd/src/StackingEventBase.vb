@@ -155,6 +155,9 @@ Partial Public MustInherit Class StackingEventBase
             Dim myDefaultName As String = ""
             Dim myResult As String = ""
 
+            ' The name it already has is left as it is; the host would count it as taken.
+            If value = m_Name Then Return
+
             ' ValidName fails only when the value has spaces, and then its conformed form is
             ' used, e.g. "My Event" becomes "My_Event". An empty value has no spaces, so it
             ' passes and is kept as empty. A Nothing value throws inside ValidName.

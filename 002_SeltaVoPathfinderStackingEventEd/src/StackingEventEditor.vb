@@ -849,11 +849,22 @@ Partial Public Class StackingEventEditor
             u_StackingEventGroupList.Expose(m_StackingEventGroup)
             ' The group counts as changed once any saved event had changes.
             m_StackingEventGroup_ChangesMade = If(m_StackingEventGroup_ChangesMade = True OrElse m_StackingEvent_ChangesMade = True, True, False)
+            m_StackingEvent_ChangesMade = False
             u_StackingEventList.Hide()
         Else
             If m_FactorPalette_WasShown Then u_StackingEventList.Show_ExternalFactorPalette(sender, e)
             'Return value, negative
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Apply keeps the event as OK does, then opens it again, so the screen stays on it and a later
+    ''' Apply or OK replaces it.
+    ''' </summary>
+    Private Sub u_StackingEventList__ApplyStackingEvent(ByVal sender As Object, ByVal e As EventArgs) Handles u_StackingEventList._ApplyStackingEvent
+        Dim applied As StackingEvent = m_StackingEvent
+        u_StackingEventList__SaveStackingEvent(sender, e)
+        If m_StackingEvent Is Nothing Then u_StackingEventGroupList__EditStackingEvent(sender, applied.Name)
     End Sub
 
     ''' <summary>

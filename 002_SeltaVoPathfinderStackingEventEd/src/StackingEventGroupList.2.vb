@@ -172,6 +172,7 @@ Partial Public Class StackingEventGroupList
 
         ' The list gets focus back even when the move was refused or the delta was zero.
         u_StackingEventsList.Select()
+        _CheckSelection()
 
     End Sub
 
@@ -205,6 +206,7 @@ Partial Public Class StackingEventGroupList
             Dim new_text As String = My.Computer.Clipboard.GetText(TextDataFormat.Text)
             Dim events As StackingEvent() = StackingEvent.Ingest_FromPaste(new_text)
             m_StackingEventGroup.StackingEvents.AddRange(events)
+            _CheckSelection()
 
         End If
 
@@ -296,6 +298,10 @@ Partial Public Class StackingEventGroupList
             For Each idx As Integer In u_StackingEventsList.SelectedIndices
                 ' loop through the selected indexes and pass in assigned stacking events
                 m_MultiSelManager.AddStackingEvent(m_StackingEventGroup.StackingEvents(idx))
+            Next
+            ' The boxes show the merged values only once the manager holds every selected event.
+            For i As Integer = 0 To 13
+                m_BindingsArray(i, 1).ReadValue()
             Next
 
         End If

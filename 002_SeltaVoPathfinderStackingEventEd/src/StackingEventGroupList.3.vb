@@ -180,6 +180,12 @@ Partial Public Class StackingEventGroupList
         u_StackingEventAbortIfMet.ThreeState = multiMode
         u_StackingEventAbortIfNotMet.ThreeState = multiMode
 
+        ' Under Mono a cleared binding still writes into its object when the field is left, so
+        ' the set not in use is kept from writing.
+        For i As Integer = 0 To 13
+            m_BindingsArray(i, 1 - intMultiMode).DataSourceUpdateMode = DataSourceUpdateMode.Never
+            m_BindingsArray(i, intMultiMode).DataSourceUpdateMode = DataSourceUpdateMode.OnValidation
+        Next
         u_StackingEventName.DataBindings.Add(m_BindingsArray(0, intMultiMode))
         u_StackingEventDescription.DataBindings.Add(m_BindingsArray(1, intMultiMode))
         u_StackingEventEnabled.DataBindings.Add(m_BindingsArray(2, intMultiMode))

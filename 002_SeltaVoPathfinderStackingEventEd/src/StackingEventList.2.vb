@@ -14,6 +14,7 @@ Partial Public Class StackingEventList
     Public Event _FillFactorPalette As EventHandler
     Public Event _ChangesMadeToStackingEvent As EventHandler
     Public Event _SaveStackingEvent As EventHandler
+    Public Event _ApplyStackingEvent As EventHandler
     Public Event _CloseStackingEventList As EventHandler
 
 #Region "Custom Events"

@@ -197,6 +197,9 @@ Partial Public Class StackingEventList
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_OkButton.Click
         RaiseEvent _SaveStackingEvent(Me, EventArgs.Empty)
     End Sub
+    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_ApplyButton.Click
+        RaiseEvent _ApplyStackingEvent(Me, EventArgs.Empty)
+    End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles u_CancelButton.Click
         RaiseEvent _CloseStackingEventList(Me, EventArgs.Empty)
     End Sub

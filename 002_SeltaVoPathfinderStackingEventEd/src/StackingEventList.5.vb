@@ -31,6 +31,12 @@ Partial Public Class StackingEventList
         Next
     End Sub
 
+    ' The event's and the factor's fields are bound once, to these; showing another event or
+    ' factor changes only what they hold. (Under Mono a removed binding still writes into its
+    ' old object when its field is left.)
+    Private ReadOnly m_StackingEventSource As New BindingSource
+    Private ReadOnly m_FactorSource As New BindingSource
+
 #Region "Expose"
 
     ''' <summary>
@@ -45,16 +51,14 @@ Partial Public Class StackingEventList
             _AddStackingEventFactors(role, m_StackingEvent.Get_FactorItems(role), False)
         Next
 
-        u_StackingEventName.DataBindings.Clear()
-        u_StackingEventDescription.DataBindings.Clear()
-        u_StackingEventActionsIfMetDelay.DataBindings.Clear()
-        u_StackingEventActionsIfNotMetDelay.DataBindings.Clear()
-        u_StackingEventQualifierLogic.DataBindings.Clear()
-        u_StackingEventName.DataBindings.Add("Text", m_StackingEvent, "Name")
-        u_StackingEventDescription.DataBindings.Add("Text", m_StackingEvent, "Description")
-        u_StackingEventActionsIfMetDelay.DataBindings.Add("Text", m_StackingEvent, "IfMetDelay_Caption")
-        u_StackingEventActionsIfNotMetDelay.DataBindings.Add("Text", m_StackingEvent, "IfNotMetDelay_Caption")
-        u_StackingEventQualifierLogic.DataBindings.Add("SelectedItem", m_StackingEvent, "Logic_Caption", False, DataSourceUpdateMode.OnPropertyChanged)
+        m_StackingEventSource.DataSource = m_StackingEvent
+        If u_StackingEventName.DataBindings.Count = 0 Then
+            u_StackingEventName.DataBindings.Add("Text", m_StackingEventSource, "Name")
+            u_StackingEventDescription.DataBindings.Add("Text", m_StackingEventSource, "Description")
+            u_StackingEventActionsIfMetDelay.DataBindings.Add("Text", m_StackingEventSource, "IfMetDelay_Caption")
+            u_StackingEventActionsIfNotMetDelay.DataBindings.Add("Text", m_StackingEventSource, "IfNotMetDelay_Caption")
+            u_StackingEventQualifierLogic.DataBindings.Add("SelectedItem", m_StackingEventSource, "Logic_Caption")
+        End If
 
         _ShowStackingEventOptions()
         _ShowFactorCounts()
@@ -98,7 +102,13 @@ Partial Public Class StackingEventList
         Dim editorControl As Control = DirectCast(editor, Control)
         editorControl.Anchor = AnchorStyles.Left Or AnchorStyles.Right
         u_FactorTraitsLayoutPanel.RowCount += 1
-        u_FactorTraitsLayoutPanel.RowStyles.Add(New RowStyle(SizeType.AutoSize))
+        ' Each row takes its editor's height (an AutoSize row squashes a multi-line editor to a
+        ' line). The row's own style is set, as the styles outlast the rows that a clear removes.
+        If u_FactorTraitsLayoutPanel.RowStyles.Count < u_FactorTraitsLayoutPanel.RowCount Then u_FactorTraitsLayoutPanel.RowStyles.Add(New RowStyle)
+        With u_FactorTraitsLayoutPanel.RowStyles(u_FactorTraitsLayoutPanel.RowCount - 1)
+            .SizeType = SizeType.Absolute
+            .Height = editorControl.Height + editorControl.Margin.Vertical
+        End With
         u_FactorTraitsLayoutPanel.Controls.Add(editorControl, 0, u_FactorTraitsLayoutPanel.RowCount - 1)
         AddHandler editor._ExposeTraitDescription, AddressOf TraitEditor__ExposeTraitDescription
     End Sub
@@ -195,8 +205,12 @@ Partial Public Class StackingEventList
         _ClearFactorDetails()
         m_LastSelectedFactor = factor
 
-        u_FactorName.DataBindings.Add("Text", factor, "Name")
-        u_FactorDescription.DataBindings.Add("Text", factor, "Description")
+        m_FactorSource.DataSource = factor
+        If u_FactorName.DataBindings.Count = 0 Then
+            u_FactorName.DataBindings.Add("Text", m_FactorSource, "Name")
+            u_FactorDescription.DataBindings.Add("Text", m_FactorSource, "Description")
+        End If
+        m_FactorSource.ResetBindings(False)
         u_FactorName.Enabled = True
         u_FactorDescription.Enabled = True
         If u_FactorTypesImageList.Images.ContainsKey(factor.Type) Then u_FactorTypePictureBox.Image = u_FactorTypesImageList.Images(factor.Type)
@@ -213,8 +227,6 @@ Partial Public Class StackingEventList
     ''' </summary>
     Private Sub _ClearFactorDetails()
         m_LastSelectedFactor = Nothing
-        u_FactorName.DataBindings.Clear()
-        u_FactorDescription.DataBindings.Clear()
         u_FactorName.Text = ""
         u_FactorDescription.Text = ""
         u_FactorName.Enabled = False
