@@ -68,6 +68,14 @@ Public Class StackingEventEditorJobsTests
         Find(Of Button)(GroupScreen, "u_EditButton").PerformClick()
     End Sub
 
+    ' Clicks an item of a list with the real mouse, with Shift held when asked.
+    Private Shared Sub ClickItem(list As ListView, index As Integer, Optional shift As Boolean = False)
+        Dim bounds As Drawing.Rectangle = list.Items(index).Bounds
+        If shift Then Xdo("keydown shift")
+        ClickOn(list, at:=New Drawing.Point(bounds.Left + 10, bounds.Top + bounds.Height \ 2))
+        If shift Then Xdo("keyup shift")
+    End Sub
+
     Private Shared Function Menu(screen As Control, name As String) As ContextMenuStrip
         Return DirectCast(screen.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(screen), ContextMenuStrip)
     End Function
@@ -80,27 +88,44 @@ Public Class StackingEventEditorJobsTests
     Public Sub AnEditedEventKeepsItsPlaceAndADuplicateNameIsRefused()
         Using server As New RunningProgram("stubs/PathfinderServer")
             RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
+            EditEvent(0)
+            Pump(500)
+            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
             EditEvent(1)
             Assert.True(EventScreen.Visible)
             Assert.Equal("Button_Route", Find(Of TextBox)(EventScreen, "u_StackingEventName").Text)
             Assert.Equal("All", Find(Of ComboBox)(EventScreen, "u_StackingEventQualifierLogic").Text)
-            Dim name As TextBox = Find(Of TextBox)(EventScreen, "u_StackingEventName")
-            name.Text = "Renamed"
-            name.DataBindings("Text").WriteValue()
-            Find(Of Button)(EventScreen, "u_OkButton").PerformClick()
+            TypeInto(Find(Of TextBox)(EventScreen, "u_StackingEventName"), "Renamed")
+            Answering(Sub() ClickOn(Find(Of Button)(EventScreen, "u_OkButton")), DialogResult.OK)
+            Assert.Empty(Messages)
             Assert.True(GroupScreen.Visible)
-            Assert.Equal("Renamed", m_Group.StackingEvents(1).Name)
+            Assert.Equal({"Mic_Live", "Renamed"}, m_Group.StackingEvents.Select(Function(e) e.Name).ToArray())
 
             Find(Of Button)(GroupScreen, "u_AddButton").PerformClick()
-            name = Find(Of TextBox)(EventScreen, "u_StackingEventName")
-            name.Text = "Mic_Live"
-            name.DataBindings("Text").WriteValue()
-            Answering(Sub() Find(Of Button)(EventScreen, "u_OkButton").PerformClick(), DialogResult.OK)
+            TypeInto(Find(Of TextBox)(EventScreen, "u_StackingEventName"), "Mic_Live")
+            Answering(Sub() ClickOn(Find(Of Button)(EventScreen, "u_OkButton")), DialogResult.OK)
             Assert.Contains("Cannot add duplicate", Messages.Single())
             Assert.Equal(2, m_Group.StackingEvents.Count)
-            Answering(Sub() Find(Of Button)(EventScreen, "u_CancelButton").PerformClick(), DialogResult.Yes)
+            Answering(Sub() ClickOn(Find(Of Button)(EventScreen, "u_CancelButton")), DialogResult.Yes)
             Assert.Contains("Changes have been made", Messages.Last())
             Assert.True(GroupScreen.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ApplyKeepsTheEventAndStaysOnIt()
+        Using server As New RunningProgram("stubs/PathfinderServer")
+            RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
+            EditEvent(0)
+            TypeInto(Find(Of TextBox)(EventScreen, "u_StackingEventDescription"), "Applied")
+            ClickOn(Find(Of Button)(EventScreen, "u_ApplyButton"))
+            Assert.True(EventScreen.Visible)
+            Assert.Equal("Applied", m_Group.StackingEvents(0).Description)
+            TypeInto(Find(Of TextBox)(EventScreen, "u_StackingEventDescription"), "Applied twice")
+            ClickOn(Find(Of Button)(EventScreen, "u_ApplyButton"))
+            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
+            Assert.True(GroupScreen.Visible)
+            Assert.Equal({"Applied twice", "A user button routes the CD player"}, m_Group.StackingEvents.Select(Function(e) e.Description).ToArray())
         End Using
     End Sub
 
@@ -109,13 +134,16 @@ Public Class StackingEventEditorJobsTests
         Using server As New RunningProgram("stubs/PathfinderServer")
             RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
             EditEvent(0)
+            ' The qualifier there is looked at first, then the new one is named.
+            Dim qualifiers As ListView = Find(Of ListView)(EventScreen, "u_QualifiersListView")
+            Pump(500)
+            ClickItem(qualifiers, 0)
             Menu(EventScreen, "u_AddFactorMenu").Items("u_AddQualifierMenuItem").PerformClick()
             Dim palette As ListView = Find(Of ListView)(Find(Of Control)(EventScreen, "u_QualifierPaletteListView"), "u_MainListView")
             Assert.True(PumpUntil(Function() palette.Items.Count > 0), "palette filled")
             Assert.Equal({"GPI State Change", "Route", "Time Range", "User Button"}, palette.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
             palette.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "GPI State Change").Selected = True
             ' A type can be added once its fields have arrived too.
-            Dim qualifiers As ListView = Find(Of ListView)(EventScreen, "u_QualifiersListView")
             Assert.True(PumpUntil(Function()
                                       If qualifiers.Items.Count = 1 Then Raise(palette, "OnDoubleClick", EventArgs.Empty)
                                       Return qualifiers.Items.Count = 2
@@ -129,12 +157,97 @@ Public Class StackingEventEditorJobsTests
             Dim router As ComboBox = traits.Controls.OfType(Of ComboBoxTraitEditor).First().Controls.Find("u_TraitValueField", True).Cast(Of ComboBox).Single()
             Assert.True(PumpUntil(Function() router.Items.Count > 1), "drop-down filled")
             Pump(500)
-            high.PerformClick()
-            Find(Of Button)(EventScreen, "u_OkButton").PerformClick()
-            Find(Of Button)(GroupScreen, "u_ApplyButton").PerformClick()
+            ClickOn(high)
+            TypeInto(Find(Of TextBox)(EventScreen, "u_FactorName"), "GPI_Pin")
+            ClickOn(Find(Of ComboBox)(EventScreen, "u_StackingEventQualifierLogic"))
+            Xdo("key Down Return Tab")
+            Pump(300)
+            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
+            ClickOn(Find(Of Button)(GroupScreen, "u_ApplyButton"))
             Assert.Contains("<GPIState>High</GPIState>", m_Saved)
+            Assert.Equal({"Mic_On_PGM", "GPI_Pin"}, m_Group.StackingEvents(0).Qualifiers.Select(Function(q) q.Name).ToArray())
+            Assert.Equal(QualifierLogicType.All, m_Group.StackingEvents(0).Logic)
             Assert.True(RunningProgram.WaitUntil(Function() server.Output.Contains("< StackEvents Refresh")), server.Output)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub LeavingAnUnchangedEventNameKeepsIt()
+        TypeInto(Find(Of TextBox)(GroupScreen, "u_StackingEventGroupName"), "Studio_B")
+        ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventName"))
+        ClickOn(Find(Of Button)(GroupScreen, "u_ApplyButton"))
+        Assert.Contains("<Name>Studio_B</Name>", m_Saved)
+        Assert.Equal({"Mic_Live", "Button_Route"}, m_Group.StackingEvents.Select(Function(e) e.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ACheckBoxClickedWithTwoEventsSelectedChangesThoseTwoOnly()
+        m_Group.StackingEvents.Add(New StackingEvent("Third"))
+        m_Group.StackingEvents(0).Enabled = False
+        m_Group.StackingEvents(1).Enabled = True
+        m_Group.StackingEvents(2).Enabled = False
+        Dim events As ListView = Find(Of ListView)(GroupScreen, "u_StackingEventsList")
+        Pump(300)
+        ClickItem(events, 0)
+        ClickItem(events, 1)
+        ClickItem(events, 2, shift:=True)
+        Dim enabled As CheckBox = Find(Of CheckBox)(GroupScreen, "u_StackingEventEnabled")
+        Assert.Equal(CheckState.Indeterminate, enabled.CheckState)
+        ClickOn(enabled)
+        Assert.Equal(CheckState.Checked, enabled.CheckState)
+        ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventGroupName"))
+        Assert.Equal({False, True, True}, m_Group.StackingEvents.Select(Function(e) e.Enabled).ToArray())
+        ' A later edit of one event leaves the earlier selection as it is.
+        ClickItem(events, 0)
+        TypeInto(Find(Of TextBox)(GroupScreen, "u_StackingEventName"), "First_Only")
+        ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventGroupName"))
+        Assert.Equal({"First_Only", "Button_Route", "Third"}, m_Group.StackingEvents.Select(Function(e) e.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub TheDetailsFollowMoveUpAndPaste()
+        Dim events As ListView = Find(Of ListView)(GroupScreen, "u_StackingEventsList")
+        Dim name As TextBox = Find(Of TextBox)(GroupScreen, "u_StackingEventName")
+        Pump(300)
+        ClickItem(events, 1)
+        ClickOn(Find(Of LinkLabel)(GroupScreen, "u_StackingEventMoveUpLink"))
+        Assert.Equal("Button_Route", m_Group.StackingEvents(0).Name)
+        Assert.Equal(events.SelectedItems(0).Text, name.Text)
+        ClickOn(Find(Of LinkLabel)(GroupScreen, "u_StackingEventCopyLink"))
+        ClickOn(Find(Of LinkLabel)(GroupScreen, "u_StackingEventPasteLink"))
+        Assert.Equal(3, m_Group.StackingEvents.Count)
+        Assert.Equal(events.SelectedItems.Cast(Of ListViewItem).Select(Function(i) i.Text).DefaultIfEmpty("").First(), name.Text)
+    End Sub
+
+    <Fact>
+    Public Sub CancelOnAnUnchangedEventClosesWithoutAsking()
+        Using server As New RunningProgram("stubs/PathfinderServer")
+            RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
+            EditEvent(0)
+            Pump(500)
+            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
+            EditEvent(1)
+            Pump(500)
+            Answering(Sub() ClickOn(Find(Of Button)(EventScreen, "u_CancelButton")), DialogResult.No)
+            Assert.Empty(Messages)
+            Assert.True(GroupScreen.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnEventWithNoDelaysCanBeLeftAndTheGroupSaved()
+        Dim events As ListView = Find(Of ListView)(GroupScreen, "u_StackingEventsList")
+        Pump(300)
+        ClickItem(events, 1)
+        Answering(Sub()
+                      ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventActionsIfMetDelay"))
+                      Xdo("key Tab")
+                      Pump(300)
+                      ClickOn(Find(Of Button)(GroupScreen, "u_ApplyButton"))
+                  End Sub, DialogResult.OK)
+        Assert.Empty(Messages)
+        Assert.Equal(0, m_Group.StackingEvents(1).IfMetDelay.TotalMilliseconds)
+        Assert.Contains("Button_Route", m_Saved)
     End Sub
 
     <Fact>

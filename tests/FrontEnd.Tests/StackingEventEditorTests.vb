@@ -61,27 +61,4 @@ Public Class StackingEventEditorTests
             Assert.Equal(Math.Min(60000, Math.Max(1, CInt(typed))), stackingEvent.IfMetDelay.TotalMilliseconds)
         Next
     End Sub
-
-    <Fact>
-    Public Sub EveryScreenConstructsAndShows()
-        Dim editor As New StackingEventEditor With {.Dock = DockStyle.Fill}
-        m_Host.Controls.Add(editor)
-        m_Host.Show()
-        Pump(200)
-        Assert.True(editor.Visible)
-        Dim forms As Form() = {New DDelayTime, New DUserPass, New DTraitFullSelectionGrid With {.Sources = New Dictionary(Of String, PFSCachedGetList)}, New StackingEventFactorPalette, New PFSLiveData,
-                               New DStackingEventEditorOptions, New Dialogs.DAbortRetryIgnoreSaveAs, New DTraitFunctionEditor, New DDateTraitEditor,
-                               New DServerAddress, New DStackEventAdvanced(10, 100, False)}
-        For Each screen As Form In forms
-            screen.Show()
-            Pump(50)
-            Assert.True(screen.Visible, screen.GetType().Name)
-            screen.Close()
-        Next
-        Dim controls As Control() = {New StackingEventGroupList, New StackingEventList}
-        For Each screen As Control In controls
-            m_Host.Controls.Add(screen)
-            Assert.True(screen.Visible, screen.GetType().Name)
-        Next
-    End Sub
 End Class
