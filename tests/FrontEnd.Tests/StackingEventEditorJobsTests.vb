@@ -136,7 +136,12 @@ Public Class StackingEventEditorJobsTests
             EditEvent(0)
             ' The qualifier there is looked at first, then the new one is named.
             Dim qualifiers As ListView = Find(Of ListView)(EventScreen, "u_QualifiersListView")
+            Dim traits As Control = Find(Of Control)(EventScreen, "u_FactorTraitsLayoutPanel")
             Pump(500)
+            ' A log message's multi-line editor keeps its height.
+            ClickItem(Find(Of ListView)(EventScreen, "u_DelayedActionsIfMetListView"), 0)
+            Assert.True(PumpUntil(Function() traits.Controls.OfType(Of MultilineTextTraitEditor).Any()), "message editor shown")
+            Assert.InRange(traits.Controls.OfType(Of MultilineTextTraitEditor).Single().Height, 100, 200)
             ClickItem(qualifiers, 0)
             Menu(EventScreen, "u_AddFactorMenu").Items("u_AddQualifierMenuItem").PerformClick()
             Dim palette As ListView = Find(Of ListView)(Find(Of Control)(EventScreen, "u_QualifierPaletteListView"), "u_MainListView")
@@ -148,7 +153,6 @@ Public Class StackingEventEditorJobsTests
                                       If qualifiers.Items.Count = 1 Then Raise(palette, "OnDoubleClick", EventArgs.Empty)
                                       Return qualifiers.Items.Count = 2
                                   End Function), "factor added")
-            Dim traits As Control = Find(Of Control)(EventScreen, "u_FactorTraitsLayoutPanel")
             Assert.True(PumpUntil(Function() traits.Controls.OfType(Of BinaryChoiceTraitEditor).Any()), "trait editors shown")
             Assert.Equal(2, m_Group.StackingEvents.Count)
             Dim high As RadioButton = traits.Controls.OfType(Of BinaryChoiceTraitEditor).Single().Controls.Find("u_ChoiceOne", True).Cast(Of RadioButton).Single()
@@ -309,6 +313,8 @@ Public Class StackingEventEditorJobsTests
                                           asked = dialog.GetType().Name
                                           Dim user As TextBox = Find(Of TextBox)(dialog, "txtUsername")
                                           Dim password As TextBox = Find(Of TextBox)(dialog, "txtPassword")
+                                          ' Fields and buttons laid out large enough to use.
+                                          asked &= If(user.Width > 150 AndAlso password.Width > 150 AndAlso Find(Of Button)(dialog, "btnOk").Height >= 20, "", " squashed")
                                           user.Focus() : user.Text = "Other"
                                           password.Focus() : password.Text = "Secret"
                                           Find(Of Button)(dialog, "btnOk").Focus()
