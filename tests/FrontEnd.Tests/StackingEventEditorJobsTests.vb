@@ -68,6 +68,14 @@ Public Class StackingEventEditorJobsTests
         Find(Of Button)(GroupScreen, "u_EditButton").PerformClick()
     End Sub
 
+    ' Edits the first event and keeps it with OK, then edits the second.
+    Private Sub EditFirstThenSecond()
+        EditEvent(0)
+        Pump(500)
+        ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
+        EditEvent(1)
+    End Sub
+
     ' Clicks an item of a list with the real mouse, with Shift held when asked.
     Private Shared Sub ClickItem(list As ListView, index As Integer, Optional shift As Boolean = False)
         Dim bounds As Drawing.Rectangle = list.Items(index).Bounds
@@ -88,10 +96,7 @@ Public Class StackingEventEditorJobsTests
     Public Sub AnEditedEventKeepsItsPlaceAndADuplicateNameIsRefused()
         Using server As New RunningProgram("stubs/PathfinderServer")
             RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
-            EditEvent(0)
-            Pump(500)
-            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
-            EditEvent(1)
+            EditFirstThenSecond()
             Assert.True(EventScreen.Visible)
             Assert.Equal("Button_Route", Find(Of TextBox)(EventScreen, "u_StackingEventName").Text)
             Assert.Equal("All", Find(Of ComboBox)(EventScreen, "u_StackingEventQualifierLogic").Text)
@@ -227,10 +232,7 @@ Public Class StackingEventEditorJobsTests
     Public Sub CancelOnAnUnchangedEventClosesWithoutAsking()
         Using server As New RunningProgram("stubs/PathfinderServer")
             RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
-            EditEvent(0)
-            Pump(500)
-            ClickOn(Find(Of Button)(EventScreen, "u_OkButton"))
-            EditEvent(1)
+            EditFirstThenSecond()
             Pump(500)
             Answering(Sub() ClickOn(Find(Of Button)(EventScreen, "u_CancelButton")), DialogResult.No)
             Assert.Empty(Messages)
