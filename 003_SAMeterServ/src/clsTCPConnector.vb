@@ -4,7 +4,8 @@ Imports System.Net.Sockets
 ''' One client accepted by clsTCPServer. It reads on a thread of its own and keeps what it has read
 ''' until strEOM, passing on whole messages only (up to the last strEOM), with this connection's
 ''' SocketID, to ReceivedDataCallback; a close by the peer is reported once through
-''' ClosedClientReport. SendData never throws, since clsTCPServer holds its lock around it.
+''' ClosedClientReport. Across all connections, one callback runs at a time. SendData never throws,
+''' since clsTCPServer holds its lock around it.
 ''' </summary>
 Class clsTCPConnector
     Implements IDisposable
@@ -21,6 +22,8 @@ Class clsTCPConnector
     Private m_Stream As NetworkStream
     Private m_Closed As Integer
     Private ReadOnly m_SendLock As New Object
+    ' The receiver of both callbacks parses one shared buffer, so all connections hand on one at a time.
+    Private Shared ReadOnly m_CallbackLock As New Object
 
     Friend Sub AcceptConnection(ByVal client As TcpClient)
         m_Client = client
@@ -43,7 +46,9 @@ Class clsTCPConnector
                 whole = pending.LastIndexOf(strEOM)
                 If whole > -1 Then
                     whole += strEOM.Length
-                    If ReceivedDataCallback IsNot Nothing Then ReceivedDataCallback(pending.Substring(0, whole), SocketID)
+                    SyncLock m_CallbackLock
+                        If ReceivedDataCallback IsNot Nothing Then ReceivedDataCallback(pending.Substring(0, whole), SocketID)
+                    End SyncLock
                     pending = pending.Substring(whole)
                 End If
             Loop
@@ -51,7 +56,9 @@ Class clsTCPConnector
         End Try
         ' Only the first of a close by the peer and Dispose gets here past the exchange.
         Try
-            If Threading.Interlocked.Exchange(m_Closed, 1) = 0 AndAlso ClosedClientReport IsNot Nothing Then ClosedClientReport(Me)
+            SyncLock m_CallbackLock
+                If Threading.Interlocked.Exchange(m_Closed, 1) = 0 AndAlso ClosedClientReport IsNot Nothing Then ClosedClientReport(Me)
+            End SyncLock
         Catch ex As Exception
         End Try
     End Sub

@@ -106,10 +106,10 @@ Class clsTCPServer
                 strId &= CStr(m_Clients.Count + 1)
                 client.SocketID = CLng(strId) + newRand.Next(1, 100000)
                 client.strEOM = Me.PortInfo.PortEOM
-                client.AcceptConnection(tcpConnect)
                 SyncLock m_Clients
                     m_Clients.Add(client)
                 End SyncLock
+                client.AcceptConnection(tcpConnect)
 
                 If Me.PortInfo.PortInitData <> Nothing Then
                     client.SendData(Me.PortInfo.PortInitData)

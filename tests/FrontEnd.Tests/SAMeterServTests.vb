@@ -25,7 +25,7 @@ Public Class MeterService
     Public ReadOnly Service As RunningProgram
 
     Public Sub New()
-        File.WriteAllLines(Channels, {"SRC 1 2 -200 -300 -250 -350", "SRC 2 2 -1000 -1000 -1000 -1000", "SRC 3 1 -150 -1000 -180 -1000", "DST 2 2 -400 -410 -450 -460"})
+        File.WriteAllLines(Channels, {"SRC 1 2 -200 -300 -250 -350", "SRC 2 2 -1000 -1000 -1000 -1000", "SRC 3 1 -150 -1000 -180 -1000", "DST 2 2 -400 -410 -450 -460", "DST 4 2 -500 -510 -550 -560"})
         Device = New RunningProgram("stubs/AxiaDevice", """" & Channels & """ --address 127.0.0.2")
         Service = New RunningProgram("003_SAMeterServ/src", asService:=True)
         RunningProgram.WaitUntil(Function() RunningProgram.Listening(9501))
@@ -82,6 +82,27 @@ Public Class SAMeterServTests
             Assert.DoesNotContain(a.Take(), Function(l) l.StartsWith("MTR DST"))
             Assert.DoesNotContain(b.Take(), Function(l) l.StartsWith("MTR SRC"))
         End Using
+        ' Whole lines from both at the same moment: each gets all of its own meters and none of the other's.
+        Dim meters = Function(c As LineClient) c.Take().Where(Function(l) l.StartsWith("MTR ")).Select(Function(l) l.Split(" "c)(1) & " " & l.Split(" "c)(4)).Distinct().OrderBy(Function(m) m).ToArray()
+        For round As Integer = 1 To 10
+            Using a As New LineClient(9501), b As New LineClient(9501)
+                Dim together As New Threading.Barrier(2)
+                Dim senders As Threading.Thread() = {
+                    New Threading.Thread(Sub()
+                                             together.SignalAndWait()
+                                             a.Send("sm SRC 127.0.0.2/1" & vbCrLf & "sm DST 127.0.0.2/2")
+                                         End Sub),
+                    New Threading.Thread(Sub()
+                                             together.SignalAndWait()
+                                             b.Send("sm SRC 127.0.0.2/3" & vbCrLf & "sm DST 127.0.0.2/4")
+                                         End Sub)}
+                Array.ForEach(senders, Sub(t) t.Start())
+                Array.ForEach(senders, Sub(t) t.Join())
+                Threading.Thread.Sleep(500)
+                Assert.Equal({"DST 127.0.0.2/2", "SRC 127.0.0.2/1"}, meters(a))
+                Assert.Equal({"DST 127.0.0.2/4", "SRC 127.0.0.2/3"}, meters(b))
+            End Using
+        Next
     End Sub
 
     <Fact>
