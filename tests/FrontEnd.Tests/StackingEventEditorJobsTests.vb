@@ -81,7 +81,8 @@ Public Class StackingEventEditorJobsTests
         Dim bounds As Drawing.Rectangle = list.Items(index).Bounds
         If shift Then Xdo("keydown shift")
         ClickOn(list, at:=New Drawing.Point(bounds.Left + 10, bounds.Top + bounds.Height \ 2))
-        If shift Then Xdo("keyup shift")
+        ' The list reads the selection again on the key's release, which Mono may take a moment to pass on.
+        If shift Then Xdo("keyup shift") : Pump(500)
     End Sub
 
     Private Shared Function Menu(screen As Control, name As String) As ContextMenuStrip
