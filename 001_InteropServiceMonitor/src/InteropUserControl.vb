@@ -53,6 +53,8 @@ Public Class InteropUserControl
     Private Sub InteropUserControl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
         ' Stop checking the service once the control is gone
         timCheckState.Enabled = False
+        m_RestartTimer.Enabled = False
+        m_RestartTimer.Dispose()
     End Sub
 
     Private Sub InteropUserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick, lblServiceState.DoubleClick
@@ -367,6 +369,7 @@ Public Class InteropUserControl
 
         ' Only check every 2 seconds whether the service has stopped.
         m_RestartTimer.Interval = 2000
+        m_RestartTimer.SynchronizingObject = Me
 
         ServiceName = String.Empty
         m_RunningColor = Drawing.Color.GreenYellow
@@ -421,6 +424,8 @@ Public Class InteropUserControl
             End If
 
         Catch ex As Exception
+            Me.lblServiceState.Text = "Unknown"
+            Me.lblServiceState.BackColor = Me.BackColor
 
         End Try
 
@@ -433,9 +438,9 @@ Public Class InteropUserControl
                 Case ServiceProcess.ServiceControllerStatus.ContinuePending
                     SAService.Start()
                 Case ServiceProcess.ServiceControllerStatus.Paused
-                    SAService.Start()
+                    SAService.Continue()
                 Case ServiceProcess.ServiceControllerStatus.PausePending
-                    SAService.Start()
+                    SAService.Continue()
                 Case ServiceProcess.ServiceControllerStatus.Running
                     SAService.Stop()
                 Case ServiceProcess.ServiceControllerStatus.StartPending
@@ -446,6 +451,7 @@ Public Class InteropUserControl
                     SAService.Stop()
             End Select
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
     End Sub
@@ -508,6 +514,7 @@ Public Class InteropUserControl
         Else
             m_RestartStartTime = DateTimeOffset.Now
         End If
+        SAService.Refresh()
         If SAService.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
             m_RestartTimer.Enabled = False
             m_RestartStartTime = Nothing
@@ -553,8 +560,8 @@ Public Class InteropUserControl
         'Enable the timer that checks the Service and if the service stops the Timer will restart the
         ' Service.
         Try
-            SAService.Stop()
             m_RestartTimer.Enabled = True
+            SAService.Stop()
         Catch ex As Exception
 
         End Try

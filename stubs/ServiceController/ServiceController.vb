@@ -58,6 +58,11 @@ Namespace System.ServiceProcess
             WriteStatus(ServiceControllerStatus.Stopped)
         End Sub
 
+        Public Sub [Continue]()
+            If ReadStatus() = ServiceControllerStatus.Stopped Then Throw New InvalidOperationException("Service " & m_ServiceName & " is not started.")
+            WriteStatus(ServiceControllerStatus.Running)
+        End Sub
+
         Private Function StateFile() As String
             Dim folder As String = Environment.GetEnvironmentVariable("SERVICE_STATE_FOLDER")
             If String.IsNullOrEmpty(folder) Then folder = Path.Combine(Path.GetTempPath(), "services")

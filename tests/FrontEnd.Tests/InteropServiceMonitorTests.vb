@@ -110,6 +110,11 @@ Public Class InteropServiceMonitorTests
         State = "Stopped"
         Pump(3200)
         Assert.Equal("Running", State)
+        ' A restart of a service that has already stopped starts it.
+        State = "Stopped"
+        m_Monitor.RestartService()
+        Pump(3200)
+        Assert.Equal("Running", State)
     End Sub
 
     <Fact>
