@@ -20,6 +20,7 @@ Public Class RightSideRightArrowButton
                 Next
                 .DrawLine(ArrowPen, StartX, StartY, StartX + 3, StartY + 3)
             End With
+            ArrowPen.Dispose()
         End If
     End Sub
 End Class
@@ -28,10 +29,10 @@ Public Class SmallFButton
     Inherits CheckBox
     Protected Overrides Sub OnPaint(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(pevent)
-        Using Font As New Font("Segoe UI Symbol", 7, FontStyle.Bold, GraphicsUnit.Point)
+        Using Font As New Font("Segoe UI Symbol", 7, FontStyle.Bold, GraphicsUnit.Point), Format As New System.Drawing.StringFormat(System.Drawing.StringFormatFlags.NoFontFallback Or System.Drawing.StringFormatFlags.NoClip)
             ' The glyph is drawn after the base paint so it overlays the check box.
             ' NoFontFallback means no substitute font is used if this one lacks the glyph.
-            pevent.Graphics.DrawString("ƒ", Font, Brushes.Black, 4, 2.5, New System.Drawing.StringFormat(System.Drawing.StringFormatFlags.NoFontFallback Or System.Drawing.StringFormatFlags.NoClip))
+            pevent.Graphics.DrawString("ƒ", Font, Brushes.Black, 4, 2.5, Format)
         End Using
     End Sub
 End Class
