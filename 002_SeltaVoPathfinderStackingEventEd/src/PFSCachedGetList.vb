@@ -302,7 +302,9 @@ Public Class PFSCachedGetList
 
             If (rowValues.Count > 0) Then
                 While (rowValues.Count > table.Columns.Count)
-                    table.Columns.Add("Unknown" & unknownColIndex)
+                    If (Not table.Columns.Contains("Unknown" & unknownColIndex)) Then
+                        table.Columns.Add("Unknown" & unknownColIndex)
+                    End If
                     unknownColIndex += 1
                 End While
 
