@@ -49,32 +49,27 @@ Public Class PFSCachedGetListList
 
 
         ' An equal version is rejected as well as an older one.
-        If (ReadyForUpdate(list.Name, list.Version)) Then
-            If (rwlThreadLocker.TryEnterReadLock(-1)) Then
-                cglOutdated = From cglMatched In Me
-                              Where cglMatched.Name = list.Name
-                              Select cglMatched
+        If (rwlThreadLocker.TryEnterWriteLock(-1)) Then
+            cglOutdated = From cglMatched In Me
+                          Where cglMatched.Name = list.Name
+                          Select cglMatched
 
-                gotMember = (cglOutdated.Count > 0)
+            listToRemove = cglOutdated.ToList()
+            gotMember = (listToRemove.Count > 0)
 
-                If (gotMember) Then
-                    listToRemove = cglOutdated.ToList()
-                End If
-
-                ' Released before Remove and Add, which take the write lock. Upgrading from a
-                ' held read lock would throw.
-                rwlThreadLocker.ExitReadLock()
-
+            ' Check, Remove and Add all run under one held write lock, so the base members are
+            ' used here. Re-entering the lock would throw.
+            If (Not listToRemove.Any(Function(cglMatched) cglMatched.Version >= list.Version)) Then
                 If (gotMember) Then
                     For Each aList As PFSCachedGetList In listToRemove
-                        Me.Remove(aList)
+                        MyBase.Remove(aList)
                     Next
                 End If
+
+                MyBase.Add(list)
             End If
 
-            ' Remove and Add lock separately, so readers can briefly find no list under this
-            ' name.
-            Me.Add(list)
+            rwlThreadLocker.ExitWriteLock()
         End If
     End Sub
 
@@ -160,8 +155,14 @@ Public Class PFSCachedGetListList
     ''' </summary>
     Public Shared Function Clone(ByRef source As PFSCachedGetListList) As PFSCachedGetListList
         Dim cfrmBuff As New PFSCachedGetListList
+        Dim sourceItems As New List(Of PFSCachedGetList)
 
-        For Each listCache As PFSCachedGetList In source
+        If (source.rwlThreadLocker.TryEnterReadLock(-1)) Then
+            sourceItems.AddRange(source)
+            source.rwlThreadLocker.ExitReadLock()
+        End If
+
+        For Each listCache As PFSCachedGetList In sourceItems
             cfrmBuff.AddOrUpdate(listCache)
         Next
 
