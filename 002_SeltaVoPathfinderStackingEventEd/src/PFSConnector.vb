@@ -262,6 +262,9 @@ Public Class PFSConnector
 
         If bolConnectionEstablished Then
             If rwlThreadLocker.TryEnterWriteLock(-1)
+                If tcpTCPClient IsNot Nothing Then
+                    tcpTCPClient.Close()
+                End If
                 tcpTCPClient = tcpClient
                 bolConnected = True
 
@@ -269,6 +272,8 @@ Public Class PFSConnector
             End If
 
             Connect_Complete()
+        ElseIf tcpClient IsNot Nothing Then
+            tcpClient.Close()
         End If
 
         ' Set after every attempt, successful or not, to release a Disconnect that is waiting.
@@ -356,6 +361,7 @@ Public Class PFSConnector
                     ' bolConnected is still True at this point, so Send goes through. When the
                     ' token is echoed back, Receive_Callback stops reading and sets
                     ' mreReceiveDone, which is awaited here for at most 3 s.
+                    Me.mreReceiveDone.Reset()
                     Me.Send("echo " & Me.strDisposeToken)
                     Me.Send("Logoff")
 
@@ -532,7 +538,10 @@ Public Class PFSConnector
         Dim socket As Socket = CType(result.AsyncState, Socket),
             length As Integer
 
-        length = socket.EndSend(result)
+        Try
+            length = socket.EndSend(result)
+        Catch ex As Exception
+        End Try
 
         ' Releases SendAndWait.
         Me.mreSent.Set()
@@ -557,7 +566,8 @@ Public Class PFSConnector
             state As PFSConnectionSocketRecvState,
             socket As Socket,
             errError As SocketError,
-            bolCurDisconnecting As Boolean = False
+            bolCurDisconnecting As Boolean = False,
+            bolCurReset As Boolean = False
 
         state = CType(result.AsyncState, PFSConnectionSocketRecvState)
         socket = state.WorkSocket
@@ -604,11 +614,12 @@ Public Class PFSConnector
             If (rwlThreadLocker.TryEnterWriteLock(1000)) Then
                 queRawDataIn.Enqueue(strResponseSet)
                 rwlThreadLocker.ExitWriteLock()
+                state.LastResponseQueued = True
 
                 areRawDataQueued.Set()
 
             Else
-                state.LastResponse = strReceivedData
+                state.LastResponse = strResponseSet
                 state.LastResponseQueued = False
 
             End If
@@ -625,7 +636,10 @@ Public Class PFSConnector
             bolCurDisconnecting = True
 
             If (rwlThreadLocker.TryEnterWriteLock(-1)) Then
-                bolConnected = False
+                bolCurReset = bolConnected AndAlso tcpTCPClient IsNot Nothing AndAlso socket Is tcpTCPClient.Client
+                If bolCurReset Then
+                    bolConnected = False
+                End If
 
                 strCurHost = strHost
                 strCurPort = "9500"
@@ -633,9 +647,11 @@ Public Class PFSConnector
                 rwlThreadLocker.ExitWriteLock()
             End If
 
-            Me.Disconnect(permanent:=False)
+            If bolCurReset Then
+                Me.Disconnect(permanent:=False)
 
-            RaiseEvent Connection_Reset(Me, New PFSConnectionResetEventArgs(errError))
+                RaiseEvent Connection_Reset(Me, New PFSConnectionResetEventArgs(errError))
+            End If
         End If
 
         If (Not bolCurDisconnecting) Then
@@ -668,7 +684,7 @@ Public Class PFSConnector
             ' Flushes a chunk still held in the state object before stopping.
             If (Not state.LastResponseQueued) Then
                 If (rwlThreadLocker.TryEnterWriteLock(2000)) Then
-                    queRawDataIn.Enqueue(strReceivedData)
+                    queRawDataIn.Enqueue(state.LastResponse)
                     rwlThreadLocker.ExitWriteLock()
                 End If
 
@@ -1016,7 +1032,7 @@ Public Class PFSConnector
         strSACmd = New Char() {" "c}
 
         strLwrCmd = fullCmd.ToLower
-        Select Case strLwrCmd.StartsWith(strBeginUC)
+        Select Case strLwrCmd.StartsWith(strBeginUC.ToLower)
             Case True
                 lngCodeOnlyStart = strLwrCmd.IndexOf(strBeginUC.ToLower)
                 lngCodeOnlyStart += strBeginUC.Length
@@ -1068,6 +1084,9 @@ Public Class PFSConnector
                 strSubItem = strSubCommand.Substring(0, strSubCommand.IndexOf("<"))
                 lngStart = strSubCommand.IndexOf(":")
                 lngStart += 1
+                If (strSubCommand.IndexOf("<", lngStart) = lngStart) Then
+                    lngStart += 1
+                End If
                 lngEnd = strSubCommand.IndexOf(">")
                 lngLength = lngEnd - lngStart
 
