@@ -256,6 +256,8 @@ Public Class PaletteListView
                 m_CachedFactorTypes.Add(sourceItem.XmlElementName, sourceItem)
             End If
         Next
+
+        tempLabel.Dispose()
     End Sub
 
     Public Sub Expose_FactorTraits(ByVal typeXmlName As String, ByVal traits As List(Of StackingEventFactorTrait))
