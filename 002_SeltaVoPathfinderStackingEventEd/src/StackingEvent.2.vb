@@ -1,6 +1,7 @@
 Imports SeltaVo.Pathfinder.StackingEventEditor.StackingEvent
 Imports System.ComponentModel
 Imports System.IO
+Imports System.Linq
 Imports System.Reflection
 
 Partial Public Class StackingEvent
@@ -290,15 +291,15 @@ Partial Public Class StackingEvent
         If Not factor Is Nothing Then
             Select Case factor.FullRole
                 Case StackingEventFactorFullRole.Qualifier
-                    lstQualifiers.UniqueName(nameToValidate, conformedName)
+                    UniqueItemName = lstQualifiers.UniqueName(nameToValidate, conformedName)
                 Case StackingEventFactorFullRole.IfMetAction
-                    lstActionsIfMet.UniqueName(nameToValidate, conformedName)
+                    UniqueItemName = lstActionsIfMet.UniqueName(nameToValidate, conformedName)
                 Case StackingEventFactorFullRole.DelayedIfMetAction
-                    lstDelayedActionsIfMet.UniqueName(nameToValidate, conformedName)
+                    UniqueItemName = lstDelayedActionsIfMet.UniqueName(nameToValidate, conformedName)
                 Case StackingEventFactorFullRole.IfNotMetAction
-                    lstActionsIfNotMet.UniqueName(nameToValidate, conformedName)
+                    UniqueItemName = lstActionsIfNotMet.UniqueName(nameToValidate, conformedName)
                 Case StackingEventFactorFullRole.DelayedIfNotMetAction
-                    lstDelayedActionsIfNotMet.UniqueName(nameToValidate, conformedName)
+                    UniqueItemName = lstDelayedActionsIfNotMet.UniqueName(nameToValidate, conformedName)
                 Case Else
                     conformedName = "Invalid_StackingEventFactor_FullRole"
             End Select
@@ -538,8 +539,8 @@ Partial Public Class StackingEvent
         Do While strValue.Contains("<EventGroup>")
             lngStartIndex = strValue.IndexOf("<EventGroup>")
             lngEndIndex = 0
-            If strValue.Contains("</EventGroup>") Then
-                lngEndIndex = strValue.IndexOf("</EventGroup>")
+            If strValue.IndexOf("</EventGroup>", lngStartIndex) >= 0 Then
+                lngEndIndex = strValue.IndexOf("</EventGroup>", lngStartIndex)
                 lngEndIndex += "</EventGroup>".Length
                 ' Example: an opening tag at 5 and a closing tag at 40 give an end of 53 (40 +
                 ' 13), so 48 characters are parsed. XElement.Parse throws on a malformed span,
@@ -784,10 +785,10 @@ Partial Public Class StackingEvent
             dicTimeTypes.Add("hr", TimeType.Hour)
             dicTimeTypes.Add("hour", TimeType.Hour)
             ' Read a value.
-            For Each timeTypeString As String In dicTimeTypes.Keys
-                ' Keys are tried in the dictionary's enumeration order, and the first key
-                ' found anywhere in the text decides the unit. A short key such as "s" or "m"
-                ' therefore also matches inside longer words.
+            For Each timeTypeString As String In dicTimeTypes.Keys.OrderByDescending(Function(k) k.Length)
+                ' Keys are tried longest first, and the first key found anywhere in the text
+                ' decides the unit. A short key such as "s" or "m" is tried only after the
+                ' longer keys.
                 If strValue Like String.Format("*{0}*", timeTypeString) Then
                     strTimeTypeKey = timeTypeString
                     itmTimeType = dicTimeTypes(timeTypeString)
@@ -798,6 +799,7 @@ Partial Public Class StackingEvent
             ' For "half a minute" the key is "m" at index 7, the prefix "half a " gives 0.5,
             ' and the result is 30,000 ms.
             Dim lngIndexOfType As Integer = strValue.IndexOf(strTimeTypeKey)
+            If lngIndexOfType < 0 Then lngIndexOfType = value.Length
             dblTimeSpan = Import_DelayCaption_Prefix(value.Substring(0, lngIndexOfType))
             'All values will be maintained in milliseconds until displayed - this will take care of rounding errors
             Select Case itmTimeType
