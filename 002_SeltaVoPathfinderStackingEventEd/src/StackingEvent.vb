@@ -476,11 +476,11 @@ Partial Public Class StackingEvent
                     Case "delayedactionsifmet"
                         For Each actnXml As XElement In i.Elements
                             ' The delay is a DelayTime child inside the delayed-actions element,
-                            ' next to the actions. It must be an integer count of milliseconds or
-                            ' Integer.Parse throws, and it is not limited to 60,000 ms the way
+                            ' next to the actions. It must be a number of milliseconds or
+                            ' Double.Parse throws, and it is not limited to 60,000 ms the way
                             ' caption input is.
                             If actnXml.Name.ToString.ToLower = "delaytime" Then
-                                .IfMetDelay = TimeSpan.FromMilliseconds(Integer.Parse(actnXml.Value.ToString))
+                                .IfMetDelay = TimeSpan.FromMilliseconds(Double.Parse(actnXml.Value.ToString))
                             Else
                                 actn = StackingEventAction.Ingest_FromXML(actnXml)
                                 actn.FullRole = StackingEventFactorFullRole.DelayedIfMetAction
@@ -490,7 +490,7 @@ Partial Public Class StackingEvent
                     Case "delayedactionsifnotmet"
                         For Each actnXml As XElement In i.Elements
                             If actnXml.Name.ToString.ToLower = "delaytime" Then
-                                .IfNotMetDelay = TimeSpan.FromMilliseconds(Integer.Parse(actnXml.Value.ToString))
+                                .IfNotMetDelay = TimeSpan.FromMilliseconds(Double.Parse(actnXml.Value.ToString))
                             Else
                                 actn = StackingEventAction.Ingest_FromXML(actnXml)
                                 actn.FullRole = StackingEventFactorFullRole.DelayedIfNotMetAction
@@ -518,8 +518,8 @@ Partial Public Class StackingEvent
         While strSrc.Contains("<EventGroup>")
             sp = strSrc.IndexOf("<EventGroup>")
             ep = 0
-            If strSrc.Contains("</EventGroup>") Then
-                ep = strSrc.IndexOf("</EventGroup>")
+            If strSrc.IndexOf("</EventGroup>", sp) >= 0 Then
+                ep = strSrc.IndexOf("</EventGroup>", sp)
                 ' 13 is the length of "</EventGroup>", so the slice includes the closing tag and
                 ' XElement.Parse receives a complete element.
                 ep += 13
@@ -614,7 +614,7 @@ Partial Public Class StackingEvent
             End If
 
             ' TotalMilliseconds is a Double, and Ingest_FromXML reads this value back with
-            ' Integer.Parse.
+            ' Double.Parse.
             .Elements(cst_arr_dlM).Elements(cst_fld_dlT).Value = source.tspDelayIfMet.TotalMilliseconds.ToString
             .Elements(cst_arr_dlN).Elements(cst_fld_dlT).Value = source.tspDelayIfNotMet.TotalMilliseconds.ToString
             '   QUALIFIERS
@@ -828,7 +828,7 @@ Partial Public Class StackingEvent
             ' seconds" gives the prefix "2 ", so 2 and 2,000 ms; "half a minute" gives "half a ",
             ' so 0.5 and 30,000 ms.
             Dim p As Integer = testValue.IndexOf(delayWord)
-            tmV = Import_DelayCaption_Prefix(value.Substring(0, p))
+            tmV = Import_DelayCaption_Prefix(value.Substring(0, Math.Max(p, 0)))
 
             Select Case tmT
                 Case TimeType.Millisecond : retVal = TimeSpan.FromMilliseconds(tmV)
