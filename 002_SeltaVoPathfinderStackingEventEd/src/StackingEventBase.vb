@@ -601,6 +601,8 @@ Public MustInherit Class StackingEventFactorBase
             End If
         End With
 
+        Return True
+
     End Function
 
     Public Function RedefineFactorType(ByVal newType As String, Optional ByVal discardedProperties As Dictionary(Of String, String) = Nothing) As Boolean Implements IStackingEventFactor.RedefineFactorType
@@ -625,7 +627,7 @@ Public MustInherit Class StackingEventFactorBase
             End If
 
             Me.strType = newType
-            Me.sdtTraits = New Dictionary(Of String, String)
+            Me.sdtTraits = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             myResult = True
 
             ' Raised before any new default traits are added by the overload below, so
