@@ -347,7 +347,9 @@ Partial Public Class StackingEventEditor
                 If m_WaitForFactorTypes IsNot Nothing Then
                     ' Replays the factor edit that was deferred while the type map was empty. This
                     ' already runs on the UI thread, so Invoke runs it synchronously.
-                    Me.Invoke(m_WaitForFactorTypes, m_WaitForFactorTypes_Args)
+                    Dim waitHandler As EventHandler(Of StackingEventFactorEditEventArgs) = m_WaitForFactorTypes
+                    m_WaitForFactorTypes = Nothing
+                    Me.Invoke(waitHandler, m_WaitForFactorTypes_Args)
                 End If
             End If
         End If
@@ -420,9 +422,13 @@ Partial Public Class StackingEventEditor
                         strFormat.Alignment = StringAlignment.Center
                         strFormat.LineAlignment = StringAlignment.Center
                         gr.DrawString("Waiting for response from" & vbNewLine & " PathfinderPC Server.", font, System.Drawing.Brushes.Black, rect, strFormat)
+                        font.Dispose()
+                        strFormat.Dispose()
                     End Using
                 End Using
+                Dim oldImage As Image = u_WaitingPictureBox.Image
                 u_WaitingPictureBox.Image = waitImage
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 u_WaitingPictureBox.Show()
                 ' The docked lists fill the whole control, so the overlay must be brought above
                 ' them to be seen.
@@ -644,16 +650,24 @@ Partial Public Class StackingEventEditor
     End Sub
 
     Private Sub m_PathfinderServerConnection_GetList_Updated(ByVal sender As Object, ByVal e As PFSCachedGetListUpdateEventArgs) Handles m_PathfinderServerConnection.GetList_Updated
-        ResubmitRequests()
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Object, PFSCachedGetListUpdateEventArgs)(AddressOf m_PathfinderServerConnection_GetList_Updated), sender, e)
+        Else
+            ResubmitRequests()
+        End If
     End Sub
 
     ''' <summary>
     ''' Loads the factor types first. The request above normally flushes parked requests already.
     ''' </summary>
     Private Sub m_PathfinderServerConnection_Login_Accepted(ByVal sender As Object, ByVal e As EventArgs) Handles m_PathfinderServerConnection.Login_Accepted
-        OnServerConnectionUpdate(String.Format("Logged in to ({0})", m_PathfinderServerConnection.Host))
-        GetListRequest(New PFSGetListRequest("StackEventChildren", AddressOf FillStackingEventFactorTypeList, ""))
-        ResubmitRequests()
+        If Me.InvokeRequired Then
+            Me.Invoke(New EventHandler(AddressOf m_PathfinderServerConnection_Login_Accepted), sender, e)
+        Else
+            OnServerConnectionUpdate(String.Format("Logged in to ({0})", m_PathfinderServerConnection.Host))
+            GetListRequest(New PFSGetListRequest("StackEventChildren", AddressOf FillStackingEventFactorTypeList, ""))
+            ResubmitRequests()
+        End If
     End Sub
 
     ''' <summary>
@@ -1075,7 +1089,7 @@ Partial Public Class StackingEventEditor
         For Each trait As StackingEventFactorTrait In m_StackingEventFactor_Type.Traits
             If m_StackingEventFactor_TraitEditors.ContainsKey(trait.Name) Then
                 Dim validTraitFound As Boolean = False
-                Dim needsUpdate As Boolean
+                Dim needsUpdate As Boolean = False
                 Dim hasChangeTraits As Boolean
                 If fullUpdate Then
                     needsUpdate = True
