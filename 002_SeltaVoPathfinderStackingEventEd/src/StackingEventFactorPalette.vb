@@ -10,6 +10,8 @@ Public Class StackingEventFactorPalette
     Private m_LayoutState As LayoutState
     Private m_ResizeBeginHeight As Integer
     Private m_ResizeBeginQualifierHeight As Integer
+    Private m_InResizeDrag As Boolean
+    Private m_LastHeight As Integer
 
     Public Event _AddFactor(ByVal sender As Object, ByVal e As IStackingEventFactor)
 
@@ -47,6 +49,7 @@ Public Class StackingEventFactorPalette
         InitializeComponent()
         ' Starts as Split to match the designer layout of two visible panes.
         m_LayoutState = LayoutState.Split
+        m_LastHeight = Me.Height
         FactorTypes_ImageList = New ImageList
         FactorTypes_ImageList_Small = New ImageList
     End Sub
@@ -165,17 +168,27 @@ Public Class StackingEventFactorPalette
     Private Sub StackingEventFactorPalette_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Only half of the growth since ResizeBegin goes to Qualifiers, so the two panes share it.
         ' Example: begin height 600 with Qualifiers at 277, now 641, gives 41 \ 2 = 20 and a
-        ' height of 297. The baseline fields stay 0 until the first ResizeBegin.
-        u_Qualifiers_GroupBox.Height = (Me.Height - m_ResizeBeginHeight) \ 2 + m_ResizeBeginQualifierHeight
+        ' height of 297. Outside a drag (maximize, restore) the growth is measured from the last height.
+        If m_InResizeDrag Then
+            u_Qualifiers_GroupBox.Height = (Me.Height - m_ResizeBeginHeight) \ 2 + m_ResizeBeginQualifierHeight
+        ElseIf Me.WindowState <> FormWindowState.Minimized Then
+            If m_LastHeight > 0 Then
+                u_Qualifiers_GroupBox.Height = (Me.Height - m_LastHeight) \ 2 + u_Qualifiers_GroupBox.Height
+            End If
+            m_LastHeight = Me.Height
+        End If
     End Sub
     Private Sub StackingEventFactorPalette_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeBegin
         ' Baseline for the Resize and ResizeEnd handlers, so each step is measured from the drag's
         ' start and not the previous step.
         m_ResizeBeginHeight = Me.Height
         m_ResizeBeginQualifierHeight = u_Qualifiers_GroupBox.Height
+        m_InResizeDrag = True
     End Sub
     Private Sub StackingEventFactorPalette_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         u_Qualifiers_GroupBox.Height = (Me.Height - m_ResizeBeginHeight) \ 2 + m_ResizeBeginQualifierHeight
+        m_InResizeDrag = False
+        m_LastHeight = Me.Height
     End Sub
 
 End Class
