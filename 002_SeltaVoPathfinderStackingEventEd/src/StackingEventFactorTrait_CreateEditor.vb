@@ -146,8 +146,9 @@ Public Module StackingEventFactorTrait_CreateEditor
                    End If
                End If
 
-               ' NOTE: this option tests for any value with the magic word "to" in it.
-               If anEntry.Contains("to") Then
+               ' NOTE: this option tests for any value with the magic word "to" in it and a number
+               ' on at least one side of it.
+               If anEntry.Contains("to") AndAlso HasParsableLimit(anEntry) Then
                    TraitValueRange = ExtractValueRange(anEntry)
                    ' Index 3 is the span, upper minus lower. "1 to 20" gives 19 and a numeric
                    ' range, while "0 to 9" gives 9 and a single-digit range. "1 to 11" gives
@@ -277,7 +278,7 @@ Public Module StackingEventFactorTrait_CreateEditor
                If _possibleValue.Contains(".") Then
                    ' Only the text after the first dot is counted. The larger count from either
                    ' side is kept.
-                   Dim _numberOfDigitsOnRightOfDecimal As Integer = _possibleValue.Split("."c)(1).Length
+                   Dim _numberOfDigitsOnRightOfDecimal As Integer = _possibleValue.Split("."c)(1).Trim().Length
 
                    If _numberOfDigitsOnRightOfDecimal > _maxDigits Then
                        _maxDigits = _numberOfDigitsOnRightOfDecimal
@@ -322,6 +323,16 @@ Public Module StackingEventFactorTrait_CreateEditor
            _valueRange(3) = _remainingPortionOfTrait
 
            Return _valueRange
+       End Function
+
+       Private Function HasParsableLimit(ByVal value As String) As Boolean
+           Dim _lowerValue As String = value.ToLower
+           Dim _positionOfTo As Integer = _lowerValue.IndexOf("to")
+           If _positionOfTo < 0 Then Return False
+           Dim _parsed As Decimal
+           Dim _culture As CultureInfo = CultureInfo.CreateSpecificCulture("en-US")
+           Return Decimal.TryParse(_lowerValue.Substring(0, _positionOfTo), NumberStyles.Number, _culture, _parsed) _
+               OrElse Decimal.TryParse(_lowerValue.Substring(_positionOfTo + 2), NumberStyles.Number, _culture, _parsed)
        End Function
 
    End Module
