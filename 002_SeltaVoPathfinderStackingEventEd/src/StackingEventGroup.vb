@@ -221,7 +221,7 @@ Public Class StackingEventGroup
             Ingest_FromFile = failedGroup
         Else
             Ingest_FromFile = Ingest_FromXML(xeData)
-            Ingest_FromFile.SaveLocation = New Uri(String.Format("file://{0}", source.FullName))
+            Ingest_FromFile.m_SaveLocation = New Uri(String.Format("file://{0}", source.FullName))
         End If
     End Function
     Public Shared Function Ingest_FromXML(ByVal source As XElement) As StackingEventGroup
@@ -232,10 +232,11 @@ Public Class StackingEventGroup
         Dim xeNewEvent As StackingEvent
         Dim newGroup As New StackingEventGroup
         Dim tmpDateTime As DateTime
+        Dim savedVersion As DateTime? = Nothing
         With newGroup
             ' Element names are matched case-insensitively, and unknown elements are ignored.
             ' Name, Description, Disabled and each added event stamp LastModified with Now. A
-            ' "Version" value therefore survives only if no such element follows it.
+            ' "Version" value is therefore kept aside and applied after the loop.
             For Each xeSource In source.Elements
                 sXmlElementName = xeSource.Name.ToString.ToLower
                 Select Case sXmlElementName
@@ -254,13 +255,16 @@ Public Class StackingEventGroup
                         End If
                     Case "version"
                         If DateTime.TryParse(xeSource.Value, tmpDateTime) Then
-                            ' The field is written directly so no change event restamps the
-                            ' time. TryParse uses the current culture, the same culture ToXML
-                            ' uses to write it.
-                            .m_LastModified = tmpDateTime
+                            ' The value is written to the field after the loop so no change
+                            ' event restamps the time. TryParse uses the current culture, the
+                            ' same culture ToXML uses to write it.
+                            savedVersion = tmpDateTime
                         End If
                 End Select
             Next
+            If savedVersion.HasValue Then
+                .m_LastModified = savedVersion.Value
+            End If
         End With
         Return newGroup
     End Function
@@ -280,8 +284,8 @@ Public Class StackingEventGroup
         While sSource.Contains("<StackEvent>")
             iStartLocation = sSource.IndexOf("<StackEvent>")
             iEndLocation = 0
-            If sSource.Contains("</StackEvent>") Then
-                iEndLocation = sSource.IndexOf("</StackEvent>")
+            If sSource.IndexOf("</StackEvent>", iStartLocation) >= 0 Then
+                iEndLocation = sSource.IndexOf("</StackEvent>", iStartLocation)
                 '   Get the index to the END of the closing token
                 iEndLocation += 13
                 strSubset = sSource.Substring(iStartLocation, iEndLocation - iStartLocation)

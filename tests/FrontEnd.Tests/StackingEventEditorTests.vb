@@ -24,18 +24,13 @@ Public Class StackingEventEditorTests
         Assert.Equal("lllll", first.ActionsIfMet(0).GetTrait("GPOState"))
 
         Dim written As String = Path.GetTempFileName()
-        File.WriteAllText(written, StackingEventGroup.ToXML(group).ToString())
+        Dim saved As XElement = StackingEventGroup.ToXML(group)
+        saved.Element("Version").Value = New Date(2020, 1, 2, 3, 4, 5).ToString()
+        File.WriteAllText(written, saved.ToString())
         Dim again As StackingEventGroup = StackingEventGroup.Ingest_FromFile(New FileInfo(written))
         File.Delete(written)
-        ' Version is the group's last-modified time, which reading a file stamps anew (SaveLocation).
-        Assert.Equal(WithoutVersion(group), WithoutVersion(again))
+        Assert.Equal(saved.ToString(), StackingEventGroup.ToXML(again).ToString())
     End Sub
-
-    Private Shared Function WithoutVersion(group As StackingEventGroup) As String
-        Dim xml As XElement = StackingEventGroup.ToXML(group)
-        xml.Element("Version").Remove()
-        Return xml.ToString()
-    End Function
 
     <Fact>
     Public Sub CopiedEventsPasteAsTheSameEvents()
