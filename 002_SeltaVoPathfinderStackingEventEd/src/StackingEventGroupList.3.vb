@@ -54,10 +54,10 @@ Partial Public Class StackingEventGroupList
                     u_StackingEventsList.Items(index).SubItems(1).Text = m_StackingEventGroup.StackingEvents(index).Description
                 End If
 
-                ' Disabled rows show Red here. _AddStackingEventToList also weighs LoopInhibited,
-                ' so a rebuild can color the same event differently.
-                If u_StackingEventsList.Items(index).BackColor <> If(m_StackingEventGroup.StackingEvents(index).Enabled, u_StackingEventsList.BackColor, Color.Red) Then
-                    u_StackingEventsList.Items(index).BackColor = If(m_StackingEventGroup.StackingEvents(index).Enabled, u_StackingEventsList.BackColor, Color.Red)
+                ' Colors follow _AddStackingEventToList: LoopInhibited takes precedence over Enabled,
+                ' so a rebuild colors the same event the same way.
+                If u_StackingEventsList.Items(index).BackColor <> If(m_StackingEventGroup.StackingEvents(index).LoopInhibited, Color.Red, If(m_StackingEventGroup.StackingEvents(index).Enabled, u_StackingEventsList.BackColor, Color.PaleVioletRed)) Then
+                    u_StackingEventsList.Items(index).BackColor = If(m_StackingEventGroup.StackingEvents(index).LoopInhibited, Color.Red, If(m_StackingEventGroup.StackingEvents(index).Enabled, u_StackingEventsList.BackColor, Color.PaleVioletRed))
                 End If
 
 
@@ -424,7 +424,7 @@ Partial Public Class StackingEventGroupList
         Dim xmlString As String
         Dim newStackingEvents As StackingEvent()
 
-        If e.Effect = DragDropEffects.Move AndAlso sender Is u_StackingEventsList Then
+        If e.Effect = DragDropEffects.Move AndAlso sender Is u_StackingEventsList AndAlso m_StackingEventsBeingMoved IsNot Nothing AndAlso m_StackingEventsBeingMoved.Length > 0 Then
 
             For Each thisStackingEvent In m_StackingEventsBeingMoved
                 m_StackingEventGroup.StackingEvents.Remove(thisStackingEvent)
@@ -571,6 +571,8 @@ Partial Public Class StackingEventGroupList
                             Next
 
                         End If
+
+                        m_StackingEventsBeingMoved = Nothing
 
                     End If
 
