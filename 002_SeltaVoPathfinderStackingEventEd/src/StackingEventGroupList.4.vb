@@ -25,6 +25,7 @@ Partial Public Class StackingEventGroupList
                 Case Else
                     MessageBox.Show(ParentForm, "Invalid Dialog Result, Please Try Again.")
             End Select
+            L_DStackEventAdvanced.Dispose()
         Else
             MessageBox.Show("No Events selected.")
             Exit Sub
