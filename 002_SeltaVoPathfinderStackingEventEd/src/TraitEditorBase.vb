@@ -237,6 +237,7 @@ Public Class TraitEditorBase
             Me.u_FunctionValueTextBox.Text = m_ValueToExpose
         Else
             Me.u_NoChange.Checked = False
+            Me.u_FunctionButton.Checked = False
             RaiseEvent _ExposeTraitValue(Me, EventArgs.Empty)
         End If
 
