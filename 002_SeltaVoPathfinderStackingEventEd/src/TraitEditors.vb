@@ -384,6 +384,7 @@ Public Class ComboBoxTraitEditor
                 End If
             End If
         Catch lEx As Exception
+            System.Diagnostics.Trace.TraceError(Me.Name & ": " & lEx.ToString)
 
         End Try
         '
