@@ -434,8 +434,8 @@ Public Class NumericUpDownTraitEditor
     'Connect the noChange check value to the form control
     Private Sub TextBoxTraitEditor__NoChangeCheckChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me._NoChangeCheckChanged
         Me.u_TraitValueField.Enabled = Not Me.u_NoChange.Checked
-        ' Zero must lie within Minimum..Maximum here, or the Value setter throws.
-        If Me.u_NoChange.Checked Then Me.u_TraitValueField.Value = 0
+        ' Zero is held within Minimum..Maximum here, because the Value setter throws outside it.
+        If Me.u_NoChange.Checked Then Me.u_TraitValueField.Value = Math.Max(Me.u_TraitValueField.Minimum, Math.Min(Me.u_TraitValueField.Maximum, 0D))
     End Sub
 
     'Connect the reconfiguration of the trait text field, function text field and noChange button to the form controls
