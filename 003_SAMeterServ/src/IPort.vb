@@ -281,7 +281,7 @@ Partial Module DataMod
                                 .Key = address
                                 .MeterData.intIONumber = ioNumber
                                 .MeterData.boolDST = isDest
-                                .strMeterLocation = clientPortId
+                                .strMeterLocation = location
                                 If router = -1 Or port = -1 Then
                                     m_PFData.GetRouterAndPointByLocation(location, isDest, router, port, True)
                                 End If
