@@ -144,6 +144,7 @@ Friend Class clsPFData
                         Else
 
                             found = True
+                            Exit Do
 
                         End If
                     Else
