@@ -4,13 +4,17 @@ Public Class frmMain
 
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DirectoryPath.TextChanged
 
-        Dim DirInfo As DirectoryInfo = New DirectoryInfo(DirectoryPath.Text)
+        Dim DirInfo As DirectoryInfo = Nothing
+        Try
+            DirInfo = New DirectoryInfo(DirectoryPath.Text)
+        Catch ex As Exception
+        End Try
         Dim FileInfo As FileInfo
         Dim AllFiles() As FileInfo
         ' Cleared first so files from a previously entered folder never remain; a folder that does
         ' not exist leaves the list empty.
         FileList.Items.Clear()
-        If DirInfo.Exists Then
+        If DirInfo IsNot Nothing AndAlso DirInfo.Exists Then
             AllFiles = DirInfo.GetFiles("*.mdb")
 
             For Each FileInfo In AllFiles
@@ -144,6 +148,7 @@ Public Class frmMain
                                 File.Copy(tempCompactFileName, l_FileName, True)
                                 results.AddMessage("Copy succeeded")
                             Catch ex As Exception
+                                results.AddMessage("Failed to copy cleaned database over original: " + ex.Message)
                                 finish = False
                             End Try
                         End If

@@ -39,6 +39,9 @@ Public Class RepairAndCompactTests
         Assert.Equal({Path.Combine(m_Folder, "app.mdb")}, list.Items.Cast(Of String)().ToArray())
         Find(Of TextBox)(m_Main, "DirectoryPath").Text = Path.Combine(m_Folder, "missing")
         Assert.Equal(0, list.Items.Count)
+        Find(Of TextBox)(m_Main, "DirectoryPath").Text = m_Folder
+        Find(Of TextBox)(m_Main, "DirectoryPath").Text = ""
+        Assert.Equal(0, list.Items.Count)
     End Sub
 
     <Fact>
