@@ -300,7 +300,7 @@ Public Class PFSConnector
                 .LastResponseQueued = True
             }
 
-            sckTCPConnection.BeginReceive(srsStateObject.buffer, 0, 1024,
+            sckTCPConnection.BeginReceive(srsStateObject.buffer, 0, PFSConnectionSocketRecvState.BUFFER_SIZE,
                                           SocketFlags.None, srdCallback, srsStateObject)
 
             thdRawDataProcessor = New Thread(AddressOf ProcessRawQueue)
@@ -663,7 +663,7 @@ Public Class PFSConnector
                 Try
                     ' Re-arms with the same state object, so held data and the dispose token carry
                     ' over. Any failure disconnects.
-                    socket.BeginReceive(state.buffer, 0, 1024,
+                    socket.BeginReceive(state.buffer, 0, PFSConnectionSocketRecvState.BUFFER_SIZE,
                                         SocketFlags.None, New AsyncCallback(AddressOf Receive_Callback), state)
                 Catch ex As SocketException
 

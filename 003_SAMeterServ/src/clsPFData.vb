@@ -85,7 +85,7 @@ Friend Class clsPFData
                 .PortInfo.PortEOM = vbCrLf
                 ' PortSettings takes "host,port". This points to the loopback address, so the
                 ' server must run on the same machine.
-                .PortInfo.PortSettings = "127.0.0.1," & 9500
+                .PortInfo.PortSettings = "127.0.0.1," & PFSSAPORT
                 .PortInfo.PortType = clsPortInfo.enumPortType.enmTCPClient
             End With
 
