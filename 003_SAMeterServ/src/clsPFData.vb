@@ -53,7 +53,7 @@ Friend Class clsPFData
     ''' </summary>
     Private m_ReceivedRouterList As Boolean = False
     Private m_ReceivedSourceList As Boolean
-    Private m_RecievedDestList As Boolean = False
+    Private m_ReceivedDestList As Boolean = False
     Private m_AddressLookupComplete As Boolean
 
     ''' <summary>
@@ -62,7 +62,7 @@ Friend Class clsPFData
     ''' </summary>
     Public Sub New()
 
-        m_RecievedDestList = False
+        m_ReceivedDestList = False
 
         Try
 
@@ -159,7 +159,7 @@ Friend Class clsPFData
                         ' AddressLookupComplete raises ReceivedPortList only when its value
                         ' changes, so this signals once per object.
                         If m_ReceivedRouterList AndAlso m_ReceivedSourceList AndAlso
-                            m_RecievedDestList AndAlso Not AddressLookupComplete Then
+                            m_ReceivedDestList AndAlso Not AddressLookupComplete Then
                             AddressLookupComplete = True
                         End If
                     End If
@@ -355,7 +355,7 @@ Friend Class clsPFData
                                 enmListType = enmListType.enmListDestAddresses
                                 lngRouterID = CLng(ListArray(2))
                                 strListVersion = ListArray(UBound(ListArray))
-                                m_RecievedDestList = True
+                                m_ReceivedDestList = True
                         End Select
 
 

@@ -24,13 +24,13 @@ Class clsTCPServer
 
     Friend Overrides Sub PortInfoChanged(ByVal oldInfo As clsPortInfo)
         Try
-            Dim sitution As Boolean
+            Dim wasListening As Boolean
             If Not m_WinsockListen Is Nothing Then
-                sitution = True
+                wasListening = True
             End If
             If Me.PortInfo.PortSettings <> oldInfo.PortSettings Then
                 CloseAll()
-                If sitution Then
+                If wasListening Then
                     Listen()
                 End If
             End If
