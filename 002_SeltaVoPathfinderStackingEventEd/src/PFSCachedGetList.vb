@@ -133,20 +133,20 @@ Public Class PFSCachedGetList
     ''' filterColumn gives headers and no rows.
     ''' </summary>
     Public Function GetRows_Filtered(ByVal filterColumn As String, ByVal filterValue As String) As PFSCachedGetList
-        Dim fcgcBuffCache As New PFSCachedGetList
+        Dim filteredList As New PFSCachedGetList
         GetHeaders().ForEach(Sub(itm)
-                                 fcgcBuffCache.tblData.Columns.Add(itm)
+                                 filteredList.tblData.Columns.Add(itm)
                              End Sub)
 
         If (tblData.Columns.Contains(filterColumn)) Then
             For Each dtrFiltered As DataRow In tblData.Rows
                 If (dtrFiltered.Item(filterColumn).ToString() Like (filterValue)) Then
-                    fcgcBuffCache.tblData.Rows.Add(dtrFiltered.ItemArray)
+                    filteredList.tblData.Rows.Add(dtrFiltered.ItemArray)
                 End If
             Next
         End If
 
-        Return fcgcBuffCache
+        Return filteredList
     End Function
 
     Public Function ToXML() As XElement

@@ -154,7 +154,7 @@ Public Class PFSCachedGetListList
     ''' one per name survives.
     ''' </summary>
     Public Shared Function Clone(ByRef source As PFSCachedGetListList) As PFSCachedGetListList
-        Dim cfrmBuff As New PFSCachedGetListList
+        Dim clonedList As New PFSCachedGetListList
         Dim sourceItems As New List(Of PFSCachedGetList)
 
         If (source.rwlThreadLocker.TryEnterReadLock(-1)) Then
@@ -163,10 +163,10 @@ Public Class PFSCachedGetListList
         End If
 
         For Each listCache As PFSCachedGetList In sourceItems
-            cfrmBuff.AddOrUpdate(listCache)
+            clonedList.AddOrUpdate(listCache)
         Next
 
-        Return cfrmBuff
+        Return clonedList
     End Function
 #End Region
 

@@ -780,7 +780,7 @@ Public Class PFSConnector
         Dim intQueCount As Integer,
             strCurCommand As String = "",
             intLength As Integer, intEndPos As Integer, intPosition As Integer,
-            bolCurDisconnectin As Boolean = False,
+            bolCurDisconnecting As Boolean = False,
             strPredicate As String,
             bolVerbose As Boolean,
             bolCmdComplete As Boolean = False,
@@ -789,25 +789,25 @@ Public Class PFSConnector
         Do
             areCommandQueued.WaitOne()
 
-            bolCurDisconnectin = False
+            bolCurDisconnecting = False
             strCurCommand = ""
 
             If (rwlThreadLocker.TryEnterReadLock(-1)) Then
                 bolVerbose = bolVerboseMode
-                bolCurDisconnectin = bolDisconnecting
+                bolCurDisconnecting = bolDisconnecting
                 intQueCount = queCommandIn.Count
                 rwlThreadLocker.ExitReadLock()
             End If
 
-            Do Until bolCurDisconnectin OrElse intQueCount = 0
+            Do Until bolCurDisconnecting OrElse intQueCount = 0
 
                 If (rwlThreadLocker.TryEnterWriteLock(-1)) Then
                     If (queCommandIn.Count > 0) Then
                         strCurCommand = queCommandIn.Dequeue
                     End If
 
-                    If (bolCurDisconnectin OrElse strCurCommand.Contains(strDisposeToken)) Then
-                        bolCurDisconnectin = True
+                    If (bolCurDisconnecting OrElse strCurCommand.Contains(strDisposeToken)) Then
+                        bolCurDisconnecting = True
                     End If
 
                     rwlThreadLocker.ExitWriteLock()
@@ -837,7 +837,7 @@ Public Class PFSConnector
 
             Loop
 
-        Loop Until bolCurDisconnectin
+        Loop Until bolCurDisconnecting
 
     End Sub
 
@@ -1048,8 +1048,8 @@ Public Class PFSConnector
         End Select
     End Sub
     Private Sub SACmd_GetList(fullCmd As String, Optional verbose As Boolean = False)
-        Dim sglSuccess As Boolean
-        Dim sgllstSuccess As PFSCachedGetList = PFSCachedGetList.Ingest_FromSAP(fullCmd)
+        Dim isNewList As Boolean
+        Dim receivedList As PFSCachedGetList = PFSCachedGetList.Ingest_FromSAP(fullCmd)
         Dim lngStart As Integer, lngEnd As Integer, lngLength As Integer
         Dim lstCommand As List(Of String)
         Dim lstCommandAdd As List(Of String),
@@ -1059,12 +1059,12 @@ Public Class PFSConnector
 
         If (rwlThreadLocker.TryEnterWriteLock(-1)) Then
             ' True when this list name was not cached before this update.
-            sglSuccess = Not lstGetList_Cache.Contains(sgllstSuccess.Name)
-            lstGetList_Cache.AddOrUpdate(sgllstSuccess)
+            isNewList = Not lstGetList_Cache.Contains(receivedList.Name)
+            lstGetList_Cache.AddOrUpdate(receivedList)
 
-            If dctGetList_Queue.ContainsKey(sgllstSuccess.Name) Then
+            If dctGetList_Queue.ContainsKey(receivedList.Name) Then
                 ' Copied under the lock, so the loop below can call Send without holding it.
-                lstCache.AddRange(dctGetList_Queue(sgllstSuccess.Name).ToArray)
+                lstCache.AddRange(dctGetList_Queue(receivedList.Name).ToArray)
             End If
 
             rwlThreadLocker.ExitWriteLock()
@@ -1092,7 +1092,7 @@ Public Class PFSConnector
 
                 strSubItemCol = strSubCommand.Substring(lngStart, lngLength)
 
-                lstResult = sgllstSuccess.GetColumn(strSubItemCol)
+                lstResult = receivedList.GetColumn(strSubItemCol)
 
                 If (lstResult.Count > 0) Then
                     For Each strResult In lstResult
@@ -1106,10 +1106,10 @@ Public Class PFSConnector
             Send(strSub)
         Next
 
-        If (sglSuccess) Then
-            RaiseEvent GetList_Updated(Me, New PFSCachedGetListUpdateEventArgs(sgllstSuccess))
+        If (isNewList) Then
+            RaiseEvent GetList_Updated(Me, New PFSCachedGetListUpdateEventArgs(receivedList))
         Else
-            RaiseEvent GetList_Updated(Me, New PFSCachedGetListUpdateEventArgs(sgllstSuccess))
+            RaiseEvent GetList_Updated(Me, New PFSCachedGetListUpdateEventArgs(receivedList))
         End If
 
         Dim lstCompleted As New List(Of PFSGetListRequest)
@@ -1119,7 +1119,7 @@ Public Class PFSConnector
         ' answered.
         If (rwlThreadLocker.TryEnterWriteLock(-1)) Then
             For Each strPendingRequest In lstGetList_Requests
-                If strPendingRequest.GetListName = sgllstSuccess.Name Then
+                If strPendingRequest.GetListName = receivedList.Name Then
                     lstCompleted.Add(strPendingRequest)
                 End If
             Next
@@ -1197,15 +1197,14 @@ Public Class PFSConnector
 
     End Sub
     Private Sub SACmd_Syntax_GetList(fullCmd As String, Optional verbose As Boolean = False)
-        Dim koGetList As New Dictionary(Of String, List(Of String))
+        Dim templatesByList As New Dictionary(Of String, List(Of String))
         Dim strLines As String()
         Dim intSubCommandEnd As Integer, intSubCommandLength As Integer, intSubCommandStart As Integer
         Dim lstLine As List(Of String)
         Dim lstCommand As New List(Of String)
 
         ' cleaning fullCmd into just the 'content'
-        Dim strLowClean As String = fullCmd
-        Dim strTrimClean As String = strLowClean.Trim(" "c, vbCr, vbLf)
+        Dim strTrimClean As String = fullCmd.Trim(" "c, vbCr, vbLf)
 
         ' The body starts after the first line; +2 skips the CRLF.
         Dim intEndPos As Integer = strTrimClean.IndexOf(vbNewLine) + 2
@@ -1219,7 +1218,7 @@ Public Class PFSConnector
 
         Dim intLen As Integer = intTrimEnd - intEndPos
         Dim strSyntaxRaw As String = strTrimClean.Substring(intEndPos, intLen)
-        Dim strLine As String, strSub As String, strTempe As String
+        Dim strLine As String, strSub As String, strPlainCommand As String
 
         ' lines can come in two basic types, it seems...
         ' subList<rowName:columnName>[option1|option2|etc]
@@ -1238,21 +1237,21 @@ Public Class PFSConnector
                 intSubCommandLength = intSubCommandEnd - intSubCommandStart
                 strSub = strLine.Substring(intSubCommandStart, intSubCommandLength)
 
-                If Not (koGetList.ContainsKey(strSub)) Then
-                    koGetList.Add(strSub, New List(Of String))
+                If Not (templatesByList.ContainsKey(strSub)) Then
+                    templatesByList.Add(strSub, New List(Of String))
                 End If
-                koGetList(strSub).Add(strLine.Trim(" "c, vbCr, vbLf))
+                templatesByList(strSub).Add(strLine.Trim(" "c, vbCr, vbLf))
 
             Else
-                strTempe = strLine
-                If strTempe.Contains("[") Then
+                strPlainCommand = strLine
+                If strPlainCommand.Contains("[") Then
                     ' Drops the bracket part and the one character before it, so "Cmd [a|b]" gives
                     ' "Cmd". A "[" at position 0 makes the length -1 and throws.
-                    strTempe = strTempe.Substring(0, strTempe.IndexOf("[") - 1)
+                    strPlainCommand = strPlainCommand.Substring(0, strPlainCommand.IndexOf("[") - 1)
                 End If
 
-                strTempe = strTempe.Trim(" "c, vbCr, vbLf)
-                lstCommand.Add(strTempe)
+                strPlainCommand = strPlainCommand.Trim(" "c, vbCr, vbLf)
+                lstCommand.Add(strPlainCommand)
             End If
         Next
 
@@ -1260,14 +1259,14 @@ Public Class PFSConnector
             dctGetList_Queue.Clear()
 
             ' Replaces the queue wholesale, discarding templates from an earlier syntax reply.
-            dctGetList_Queue = koGetList
+            dctGetList_Queue = templatesByList
 
             rwlThreadLocker.ExitWriteLock()
         End If
 
         ' Plain lines are sent as commands right away, outside the lock.
-        For Each strTempe In lstCommand
-            Send(strTempe)
+        For Each strPlainCommand In lstCommand
+            Send(strPlainCommand)
         Next
 
     End Sub
