@@ -204,6 +204,8 @@ Public Class StackingEventEditorJobsTests
         Dim enabled As CheckBox = Find(Of CheckBox)(GroupScreen, "u_StackingEventEnabled")
         Assert.Equal(CheckState.Indeterminate, enabled.CheckState)
         ClickOn(enabled)
+        ' Under load Mono may hand the click on after ClickOn has stopped pumping.
+        PumpUntil(Function() enabled.CheckState <> CheckState.Indeterminate, 3000)
         Assert.Equal(CheckState.Checked, enabled.CheckState)
         ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventGroupName"))
         Assert.Equal({False, True, True}, m_Group.StackingEvents.Select(Function(e) e.Enabled).ToArray())
