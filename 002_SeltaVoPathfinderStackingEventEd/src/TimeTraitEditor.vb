@@ -185,6 +185,9 @@ Public Class TimeTraitEditor
             dateTimeValues = traitValue.Split(" "c)
             If dateTimeValues.Count >= 1 Then
                 timeComponent = dateTimeValues(0)
+                ' A time of hours alone, or of hours and minutes, gets its missing fields as empty
+                ' ones, which the loop below fills with zeros: "9:05" becomes "09:05:00".
+                If timeComponent.Length > 0 Then timeComponent &= New String(":"c, Math.Max(0, 3 - timeComponent.Split(":"c).Length))
                 ' Pads each field to two digits, one digit per pass, until the text is 8
                 ' characters. For example, "9:5:3" becomes "09:5:3", then "09:05:3", then
                 ' "09:05:03". An empty time skips the loop.

@@ -182,6 +182,21 @@ Public Class StackingEventEditorJobsTests
     End Sub
 
     <Fact>
+    Public Sub ATimeOfHoursAndMinutesIsShownWithZeroSeconds()
+        Using server As New RunningProgram("stubs/PathfinderServer")
+            RunningProgram.WaitUntil(Function() RunningProgram.Listening(9500))
+            m_Group.StackingEvents(0).Qualifiers.Add(StackingEventQualifier.Ingest_FromXML(<TimeRange><Name>Evening</Name><Start>9:05 PM</Start></TimeRange>))
+            EditEvent(0)
+            Pump(500)
+            ClickItem(Find(Of ListView)(EventScreen, "u_QualifiersListView"), 1)
+            Dim traits As Control = Find(Of Control)(EventScreen, "u_FactorTraitsLayoutPanel")
+            Assert.True(PumpUntil(Function() traits.Controls.OfType(Of TimeTraitEditor).Any()), "time editor shown")
+            Pump(500)
+            Assert.Equal("09:05:00", traits.Controls.OfType(Of TimeTraitEditor).Single().Controls.Find("u_TimeMaskedTextBox", True).Single().Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LeavingAnUnchangedEventNameKeepsIt()
         TypeInto(Find(Of TextBox)(GroupScreen, "u_StackingEventGroupName"), "Studio_B")
         ClickOn(Find(Of TextBox)(GroupScreen, "u_StackingEventName"))
