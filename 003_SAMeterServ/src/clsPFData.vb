@@ -211,8 +211,8 @@ Friend Class clsPFData
             ' including reconnects. Each router reply then triggers the per-router requests in
             ' ProcessList.
             If strState.StartsWith("TCPClient Connected") Then
-                'Login to server to access PF data
-                PFSAPort.SendData("Login Admin Admin" & vbCrLf, -1)
+                'Login to server to access PF data, with the account in the service's settings (App.config)
+                PFSAPort.SendData("Login " & Configuration.ConfigurationManager.AppSettings("PathfinderUser") & " " & Configuration.ConfigurationManager.AppSettings("PathfinderPassword") & vbCrLf, -1)
 
                 'Ask for list of active routers
                 PFSAPort.SendData("GetList Routers Metered" & vbCrLf, -1)
