@@ -74,11 +74,19 @@ Class clsTCPServer
         Try
             If m_WinsockListen Is Nothing Then
                 m_Clients = New Collection()
+                ' The port is taken here, before PortOpen returns, so that a second open finds it
+                ' taken and a port that can't be had leaves it closed.
+                If CInt(Me.PortInfo.PortSettings) < 1 Then
+                    m_WinsockListen = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, 8000)
+                Else
+                    m_WinsockListen = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, CInt(Me.PortInfo.PortSettings))
+                End If
+                m_WinsockListen.Start()
                 m_Listener = New System.Threading.Thread(AddressOf ListenerThreadEntry)
                 m_Listener.Start()
             End If
         Catch ex As Exception
-
+            m_WinsockListen = Nothing
         End Try
     End Sub
 
@@ -89,32 +97,29 @@ Class clsTCPServer
         Dim client As clsTCPConnector
         Dim newRand As New Random()
 
-        If CInt(Me.PortInfo.PortSettings) < 1 Then
-            m_WinsockListen = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, 8000)
-        Else
-            m_WinsockListen = New System.Net.Sockets.TcpListener(System.Net.IPAddress.Any, CInt(Me.PortInfo.PortSettings))
-        End If
-
-        m_WinsockListen.Start()
         Try
             Do
                 tcpConnect = m_WinsockListen.AcceptTcpClient
-                client = New clsTCPConnector
-                client.ReceivedDataCallback = New clsTCPConnector.ProcessReceivedData(AddressOf Me.ClientReceivedData)
-                client.ClosedClientReport = New clsTCPConnector.ReportClosedClientConnection(AddressOf Me.ClientClosed)
-                strId = Format(Now(), "yyyymmddhhmmss")
-                strId &= CStr(m_Clients.Count + 1)
-                client.SocketID = CLng(strId) + newRand.Next(1, 100000)
-                client.strEOM = Me.PortInfo.PortEOM
-                SyncLock m_Clients
-                    m_Clients.Add(client)
-                End SyncLock
-                client.AcceptConnection(tcpConnect)
+                ' Only the listener's end stops the loop; a client that fails here is passed over.
+                Try
+                    client = New clsTCPConnector
+                    client.ReceivedDataCallback = New clsTCPConnector.ProcessReceivedData(AddressOf Me.ClientReceivedData)
+                    client.ClosedClientReport = New clsTCPConnector.ReportClosedClientConnection(AddressOf Me.ClientClosed)
+                    strId = Format(Now(), "yyyymmddhhmmss")
+                    strId &= CStr(m_Clients.Count + 1)
+                    client.SocketID = CLng(strId) + newRand.Next(1, 100000)
+                    client.strEOM = Me.PortInfo.PortEOM
+                    SyncLock m_Clients
+                        m_Clients.Add(client)
+                    End SyncLock
+                    client.AcceptConnection(tcpConnect)
 
-                If Me.PortInfo.PortInitData <> Nothing Then
-                    client.SendData(Me.PortInfo.PortInitData)
-                End If
-                TripPortStateChanged(PortState(), Me.PortInfo.PortID)
+                    If Me.PortInfo.PortInitData <> Nothing Then
+                        client.SendData(Me.PortInfo.PortInitData)
+                    End If
+                    TripPortStateChanged(PortState(), Me.PortInfo.PortID)
+                Catch ex As Exception
+                End Try
             Loop
         Catch ex As Exception
         End Try
@@ -203,6 +208,7 @@ Class clsTCPServer
             End SyncLock
             m_SendLock.ReleaseWriterLock()
         Catch ex As Exception
+            If m_SendLock.IsWriterLockHeld Then m_SendLock.ReleaseWriterLock()
             Throw New Exception("TCP Server SendData Error - " & Err.Description)
         End Try
     End Sub

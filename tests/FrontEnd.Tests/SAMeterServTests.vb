@@ -14,6 +14,22 @@ Public Class SAMeterServStartTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WithTheClientPortTakenTheServiceKeepsRunning()
+        Dim taken As New Net.Sockets.TcpListener(Net.IPAddress.Any, 9501)
+        taken.Start()
+        Try
+            Using server As New RunningProgram("stubs/PathfinderServer"), service As New RunningProgram("003_SAMeterServ/src", asService:=True)
+                Assert.True(RunningProgram.WaitUntil(Function() server.Output.Contains("GetList DestinationAddresses 1")))
+                Threading.Thread.Sleep(2000)
+                Assert.True(service.Running)
+                Assert.True(service.Terminate())
+            End Using
+        Finally
+            taken.Stop()
+        End Try
+    End Sub
 End Class
 
 Public Class MeterService

@@ -41,6 +41,12 @@ Public Class RunningProgram
         End Get
     End Property
 
+    Public ReadOnly Property Running As Boolean
+        Get
+            Return Not m_Process.HasExited
+        End Get
+    End Property
+
     ' Stops it as the service manager does (SIGTERM) and waits for it to end.
     Public Function Terminate() As Boolean
         Process.Start("kill", "-TERM " & m_Process.Id).WaitForExit()
